@@ -1,0 +1,8 @@
+using System.Data.SqlClient;
+
+namespace GlobalClass
+{
+    public class clsCheck
+    {
+    }
+}

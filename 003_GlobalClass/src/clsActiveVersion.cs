@@ -1,0 +1,11 @@
+namespace GlobalClass
+{
+    /// <summary>
+    /// Has no members, so it carries no state or behaviour of its own.
+    /// </summary>
+    class clsActiveVersion
+    {
+    }
+
+    
+}
