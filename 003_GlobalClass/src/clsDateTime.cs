@@ -334,7 +334,7 @@ namespace GlobalClass
             /// </summary>
             public clsDate()
             {
-                DayOfWeeks.Add("en", new string[] { "Sunday", "Monday", "Tuesday", "Thursday", "Wednesday", "Friday", "Saturday" });
+                DayOfWeeks.Add("en", new string[] { "Sunday", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday" });
                 DayOfWeeks.Add("fa", new string[] { "یک شنبه", "دو شنبه", "سه شنبه", "چهار شنبه", "پنج شنبه", "جمعه", "شنبه" });
             }
 
@@ -783,12 +783,12 @@ namespace GlobalClass
             /// <returns></returns>
             public int CompareDate(clsDate date)
             {
-                // Gives an approximate day gap using 365-day years and 30-day months. The borrow
-                // also fires when the day difference is exactly 0.
+                // Gives an approximate day gap using 365-day years and 30-day months, borrowing a
+                // month when the day difference is negative and a year when the month one is.
                 int y = (Year - date.Year);
                 int m = (Month - date.Month);
                 int d = (Day - date.Day);
-                if (d < 1)
+                if (d < 0)
                 {
                     if (!(date.Month > 6)) d += 31;
                     if ((date.Month > 6) && (date.Month < 12)) d += 30;
@@ -796,7 +796,7 @@ namespace GlobalClass
                     if (date.Month == 12 && !IsLeap) d += 29;
                     m--;
                 }
-                if (m < 1)
+                if (m < 0)
                 {
                     m += 12;
                     y--;

@@ -498,7 +498,7 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
         {
             try
             {
-                clsDataBase.cnnServer5 = new clsConnection(true, "172.31.64.5\\Node", "DynamicsAX", "", "");
+                clsDataBase.cnnServer5 = new clsConnection(true, System.Configuration.ConfigurationManager.AppSettings["HeadOfficeServer"] ?? "172.31.64.5\\Node", "DynamicsAX", "", "");
             }
             catch
             {
