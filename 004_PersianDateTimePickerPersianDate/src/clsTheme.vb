@@ -234,8 +234,9 @@ Public Class clsTheme
 
     ''' <summary>
     ''' Copies the colours currently shown on a theme form back into this object. Controls are
-    ''' looked up by name, first pnlMain on the form and then the rest inside pnlMain. Renaming or
-    ''' moving any of them in the designer stops that value from being read.
+    ''' looked up by name, first pnlMain on the form, then the rest inside pnlMain, and the month,
+    ''' year and navigation buttons inside pnlMain's pnlHeder. Renaming or moving any of them in the
+    ''' designer stops that value from being read.
     ''' </summary>
     Public Sub setColor(ByVal frm As frmThems)
         MessageBox.Show("1")
@@ -251,10 +252,10 @@ Public Class clsTheme
             pnlMainImage = frm.Controls("pnlMain").BackgroundImage
             pnlHederBC = frm.Controls("pnlMain").Controls("pnlHeder").BackColor
             pnlHederFC = frm.Controls("pnlMain").Controls("pnlHeder").ForeColor
-            lblMonthBC = frm.Controls("pnlMain").Controls("lblMonth").BackColor
-            lblMonthFC = frm.Controls("pnlMain").Controls("lblMonth").ForeColor
-            lblYearBC = frm.Controls("pnlMain").Controls("lblYear").BackColor
-            lblYearFC = frm.Controls("pnlMain").Controls("lblYear").ForeColor
+            lblMonthBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblMonth").BackColor
+            lblMonthFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblMonth").ForeColor
+            lblYearBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblYear").BackColor
+            lblYearFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblYear").ForeColor
             lblWeekBC = frm.Controls("pnlMain").Controls("lblWeek").BackColor
             lblWeekFC = frm.Controls("pnlMain").Controls("lblWeek").ForeColor
             lblTodayBC = frm.Controls("pnlMain").Controls("lblToday").BackColor
@@ -263,10 +264,10 @@ Public Class clsTheme
             lblTodayValueFC = frm.Controls("pnlMain").Controls("lblTodayValue").ForeColor
             pnlLine1BC = frm.Controls("pnlMain").Controls("pnlLine1").BackColor
             pnlLine2BC = frm.Controls("pnlMain").Controls("pnlLine2").BackColor
-            btnNextBC = frm.Controls("pnlMain").Controls("btnNext").BackColor
-            btnNextFC = frm.Controls("pnlMain").Controls("btnNext").ForeColor
-            btnPreviousBC = frm.Controls("pnlMain").Controls("btnPrevious").BackColor
-            btnPreviousFC = frm.Controls("pnlMain").Controls("btnPrevious").ForeColor
+            btnNextBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnNext").BackColor
+            btnNextFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnNext").ForeColor
+            btnPreviousBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnPrevious").BackColor
+            btnPreviousFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnPrevious").ForeColor
             ' The select and today colours are not stored on dedicated controls. They are sampled
             ' from these day cells, so the cells must carry those colours at the moment this runs.
             selectColorBC = frm.Controls("pnlMain").Controls("l36").BackColor
@@ -295,10 +296,10 @@ Public Class clsTheme
             pnlMainImage = frm.Controls("pnlMain").BackgroundImage
             pnlHederBC = frm.Controls("pnlMain").Controls("pnlHeder").BackColor
             pnlHederFC = frm.Controls("pnlMain").Controls("pnlHeder").ForeColor
-            lblMonthBC = frm.Controls("pnlMain").Controls("lblMonth").BackColor
-            lblMonthFC = frm.Controls("pnlMain").Controls("lblMonth").ForeColor
-            lblYearBC = frm.Controls("pnlMain").Controls("lblYear").BackColor
-            lblYearFC = frm.Controls("pnlMain").Controls("lblYear").ForeColor
+            lblMonthBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblMonth").BackColor
+            lblMonthFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblMonth").ForeColor
+            lblYearBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblYear").BackColor
+            lblYearFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("lblYear").ForeColor
             lblWeekBC = frm.Controls("pnlMain").Controls("lblWeek").BackColor
             lblWeekFC = frm.Controls("pnlMain").Controls("lblWeek").ForeColor
             lblTodayBC = frm.Controls("pnlMain").Controls("lblToday").BackColor
@@ -307,10 +308,10 @@ Public Class clsTheme
             lblTodayValueFC = frm.Controls("pnlMain").Controls("lblTodayValue").ForeColor
             pnlLine1BC = frm.Controls("pnlMain").Controls("pnlLine1").BackColor
             pnlLine2BC = frm.Controls("pnlMain").Controls("pnlLine2").BackColor
-            btnNextBC = frm.Controls("pnlMain").Controls("btnNext").BackColor
-            btnNextFC = frm.Controls("pnlMain").Controls("btnNext").ForeColor
-            btnPreviousBC = frm.Controls("pnlMain").Controls("btnPrevious").BackColor
-            btnPreviousFC = frm.Controls("pnlMain").Controls("btnPrevious").ForeColor
+            btnNextBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnNext").BackColor
+            btnNextFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnNext").ForeColor
+            btnPreviousBC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnPrevious").BackColor
+            btnPreviousFC = frm.Controls("pnlMain").Controls("pnlHeder").Controls("btnPrevious").ForeColor
             selectColorBC = frm.Controls("pnlMain").Controls("l36").BackColor
             selectColorFC = frm.Controls("pnlMain").Controls("l36").ForeColor
             todayColorBC = frm.Controls("pnlMain").Controls("l37").BackColor

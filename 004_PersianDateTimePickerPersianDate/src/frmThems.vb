@@ -54,7 +54,11 @@ Public Class frmThems
     End Sub
 
     Private Sub BtnImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnImage.Click
-
+        Dim objImage As New OpenFileDialog()
+        objImage.Filter = "Images(*.bmp;*.jpg;*.jpeg;*.gif;*.png)|*.bmp;*.jpg;*.jpeg;*.gif;*.png"
+        If (objImage.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            Me.pnlMain.BackgroundImage = Image.FromFile(objImage.FileName)
+        End If
     End Sub
 
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
@@ -106,50 +110,50 @@ Public Class frmThems
         Me.l37.BackColor = themes.todayColorBC
         Me.l37.ForeColor = themes.todayColorFC
 
-        Me.l1.ForeColor = themes.lblDaysBC
-        Me.l2.ForeColor = themes.lblDaysBC
-        Me.l3.ForeColor = themes.lblDaysBC
-        Me.l4.ForeColor = themes.lblDaysBC
-        Me.l5.ForeColor = themes.lblDaysBC
-        Me.l6.ForeColor = themes.lblDaysBC
-        Me.l7.ForeColor = themes.lblDaysBC
-        Me.l8.ForeColor = themes.lblDaysBC
-        Me.l9.ForeColor = themes.lblDaysBC
-        Me.l10.ForeColor = themes.lblDaysBC
-        Me.l11.ForeColor = themes.lblDaysBC
-        Me.l12.ForeColor = themes.lblDaysBC
-        Me.l13.ForeColor = themes.lblDaysBC
+        Me.l1.BackColor = themes.lblDaysBC
+        Me.l2.BackColor = themes.lblDaysBC
+        Me.l3.BackColor = themes.lblDaysBC
+        Me.l4.BackColor = themes.lblDaysBC
+        Me.l5.BackColor = themes.lblDaysBC
+        Me.l6.BackColor = themes.lblDaysBC
+        Me.l7.BackColor = themes.lblDaysBC
+        Me.l8.BackColor = themes.lblDaysBC
+        Me.l9.BackColor = themes.lblDaysBC
+        Me.l10.BackColor = themes.lblDaysBC
+        Me.l11.BackColor = themes.lblDaysBC
+        Me.l12.BackColor = themes.lblDaysBC
+        Me.l13.BackColor = themes.lblDaysBC
 
-        Me.l14.ForeColor = themes.lblDaysBC
-        Me.l15.ForeColor = themes.lblDaysBC
-        Me.l16.ForeColor = themes.lblDaysBC
-        Me.l17.ForeColor = themes.lblDaysBC
-        Me.l18.ForeColor = themes.lblDaysBC
-        Me.l19.ForeColor = themes.lblDaysBC
-        Me.l20.ForeColor = themes.lblDaysBC
-        Me.l21.ForeColor = themes.lblDaysBC
-        Me.l22.ForeColor = themes.lblDaysBC
-        Me.l23.ForeColor = themes.lblDaysBC
-        Me.l24.ForeColor = themes.lblDaysBC
-        Me.l25.ForeColor = themes.lblDaysBC
-        Me.l26.ForeColor = themes.lblDaysBC
-        Me.l27.ForeColor = themes.lblDaysBC
-        Me.l28.ForeColor = themes.lblDaysBC
-        Me.l29.ForeColor = themes.lblDaysBC
-        Me.l30.ForeColor = themes.lblDaysBC
-        Me.l31.ForeColor = themes.lblDaysBC
-        Me.l32.ForeColor = themes.lblDaysBC
-        Me.l33.ForeColor = themes.lblDaysBC
-        Me.l34.ForeColor = themes.lblDaysBC
-        Me.l35.ForeColor = themes.lblDaysBC
+        Me.l14.BackColor = themes.lblDaysBC
+        Me.l15.BackColor = themes.lblDaysBC
+        Me.l16.BackColor = themes.lblDaysBC
+        Me.l17.BackColor = themes.lblDaysBC
+        Me.l18.BackColor = themes.lblDaysBC
+        Me.l19.BackColor = themes.lblDaysBC
+        Me.l20.BackColor = themes.lblDaysBC
+        Me.l21.BackColor = themes.lblDaysBC
+        Me.l22.BackColor = themes.lblDaysBC
+        Me.l23.BackColor = themes.lblDaysBC
+        Me.l24.BackColor = themes.lblDaysBC
+        Me.l25.BackColor = themes.lblDaysBC
+        Me.l26.BackColor = themes.lblDaysBC
+        Me.l27.BackColor = themes.lblDaysBC
+        Me.l28.BackColor = themes.lblDaysBC
+        Me.l29.BackColor = themes.lblDaysBC
+        Me.l30.BackColor = themes.lblDaysBC
+        Me.l31.BackColor = themes.lblDaysBC
+        Me.l32.BackColor = themes.lblDaysBC
+        Me.l33.BackColor = themes.lblDaysBC
+        Me.l34.BackColor = themes.lblDaysBC
+        Me.l35.BackColor = themes.lblDaysBC
 
-        Me.l36.ForeColor = themes.selectColorBC
-        Me.l37.ForeColor = themes.todayColorBC
-        Me.l38.ForeColor = themes.lblDaysBC
-        Me.l39.ForeColor = themes.lblDaysBC
-        Me.l40.ForeColor = themes.lblDaysBC
-        Me.l41.ForeColor = themes.lblDaysBC
-        Me.l42.ForeColor = themes.lblDaysBC
+        Me.l36.BackColor = themes.selectColorBC
+        Me.l37.BackColor = themes.todayColorBC
+        Me.l38.BackColor = themes.lblDaysBC
+        Me.l39.BackColor = themes.lblDaysBC
+        Me.l40.BackColor = themes.lblDaysBC
+        Me.l41.BackColor = themes.lblDaysBC
+        Me.l42.BackColor = themes.lblDaysBC
         '---------------------------------------------------------------------------------------
         Me.l1.ForeColor = themes.lblDaysFC
         Me.l2.ForeColor = themes.lblDaysFC
