@@ -11,13 +11,19 @@ namespace Tests
 {
     public class FileTests
     {
+        /// <summary>A server file and the store's copy of it, written at the same time.</summary>
+        private static void SameFile(string server, string store, string name)
+        {
+            File.WriteAllText(Path.Combine(server, name), name);
+            File.Copy(Path.Combine(server, name), Path.Combine(store, name));
+            File.SetLastWriteTime(Path.Combine(store, name), File.GetLastWriteTime(Path.Combine(server, name)));
+        }
+
         [Fact]
         public void AServerFileIsComparedWithTheStoresCopy()
         {
             string server = Files.NewFolder(), store = Files.NewFolder();
-            File.WriteAllText(Path.Combine(server, "a.txt"), "a");
-            File.Copy(Path.Combine(server, "a.txt"), Path.Combine(store, "a.txt"));
-            File.SetLastWriteTime(Path.Combine(store, "a.txt"), File.GetLastWriteTime(Path.Combine(server, "a.txt")));
+            SameFile(server, store, "a.txt");
             var same = new clsFileStoreServer(Path.Combine(server, "a.txt"), Path.Combine(store, "a.txt"));
             Assert.False(same.Change);
             Assert.Equal(new[] { "a.txt", ".txt" }, new[] { same.StoreFullName.Name, same.StoreFullName.Extension });
@@ -103,9 +109,7 @@ namespace Tests
         public void ShowListPutsServerAndStoreFilesSideBySide()
         {
             string server = Files.NewFolder(), store = Files.NewFolder();
-            File.WriteAllText(Path.Combine(server, "same.txt"), "s");
-            File.Copy(Path.Combine(server, "same.txt"), Path.Combine(store, "same.txt"));
-            File.SetLastWriteTime(Path.Combine(store, "same.txt"), File.GetLastWriteTime(Path.Combine(server, "same.txt")));
+            SameFile(server, store, "same.txt");
             Directory.CreateDirectory(Path.Combine(server, "sub"));
             File.WriteAllText(Path.Combine(server, "sub", "changed.txt"), "c");
             Directory.CreateDirectory(Path.Combine(store, "sub"));
