@@ -43,7 +43,7 @@ sealed class Token
 
 sealed class SqlEngine : IDisposable
 {
-    private static readonly string[] StatementStarts = { "INSERT", "UPDATE", "DELETE", "DECLARE", "CREATE", "DROP", "ALTER", "SELECT", "SET" };
+    private static readonly string[] StatementStarts = { "INSERT", "UPDATE", "DELETE", "DECLARE", "CREATE", "SELECT", "SET" };
     private readonly string folder;
     private readonly SqliteConnection db;
     private readonly Dictionary<string, object> variables = new(StringComparer.OrdinalIgnoreCase);
@@ -63,7 +63,6 @@ sealed class SqlEngine : IDisposable
         db.CreateFunction("day", (string d) => Date(d)?.Day);
         db.CreateFunction("datepart", (string part, string d) => DatePart(part, Date(d)));
         db.CreateFunction("tsql_right", (string s, int n) => s == null ? null : s.Length <= n ? s : s[^n..]);
-        db.CreateFunction("tsql_left", (string s, int n) => s == null ? null : s.Length <= n ? s : s[..n]);
     }
 
     private static DateTime? Date(string text) =>
@@ -74,9 +73,6 @@ sealed class SqlEngine : IDisposable
         if (d == null) return null;
         switch (part.ToUpperInvariant())
         {
-            case "YEAR": case "YY": case "YYYY": return d.Value.Year;
-            case "MONTH": case "MM": case "M": return d.Value.Month;
-            case "DAY": case "DD": case "D": return d.Value.Day;
             case "HOUR": case "HH": return d.Value.Hour;
             case "MINUTE": case "MI": case "N": return d.Value.Minute;
             case "SECOND": case "SS": case "S": return d.Value.Second;
@@ -251,7 +247,7 @@ sealed class SqlEngine : IDisposable
         return null;
     }
 
-    /// <summary>T-SQL forms rewritten for SQLite: [names], N'..', DATEPART, RIGHT/LEFT, ISNULL and string +.</summary>
+    /// <summary>T-SQL forms rewritten for SQLite: [names], N'..', DATEPART, RIGHT, ISNULL and string +.</summary>
     public static string Translate(List<Token> tokens)
     {
         var sql = new StringBuilder();
@@ -262,7 +258,7 @@ sealed class SqlEngine : IDisposable
             bool call = next != null && next.Text == "(";
             if (t.Kind == Token.Kinds.String) sql.Append(t.Text[0] == '\'' ? t.Text : t.Text[1..]);
             else if (t.Is("ISNULL") && call) sql.Append("IFNULL");
-            else if ((t.Is("RIGHT") || t.Is("LEFT")) && call) sql.Append("tsql_" + t.Text.ToLowerInvariant());
+            else if (t.Is("RIGHT") && call) sql.Append("tsql_right");
             else if (t.Is("DATEPART") && call)
             {
                 int open = tokens.IndexOf(next, i);

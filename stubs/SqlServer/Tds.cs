@@ -111,20 +111,17 @@ sealed class TdsReader
         byte type = Byte();
         switch (type)
         {
-            case 0x26: case 0x68: case 0x6D: // INTN, BITN, FLTN
+            case 0x26: // INTN
             {
                 Byte();
                 int length = Byte();
                 if (length == 0) return DBNull.Value;
                 var bytes = Bytes(length);
-                if (type == 0x6D) return length == 4 ? BitConverter.ToSingle(bytes) : BitConverter.ToDouble(bytes);
                 long v = 0;
                 for (int i = length - 1; i >= 0; i--) v = (v << 8) | bytes[i];
                 if (length == 4) v = (int)v; else if (length == 2) v = (short)v;
                 return v;
             }
-            case 0x38: return (long)Int(); // INT
-            case 0x7F: return (long)ULong(); // BIGINT
             case 0xE7: case 0xEF: case 0xA7: case 0xAF: case 0xA5: case 0xAD: // (N)VARCHAR, (N)CHAR, VARBINARY, BINARY
             {
                 int maxLength = UShort();
