@@ -39,12 +39,13 @@ namespace Tests
         public void ExecuteQueryRollsBackTheWholeBatchAndLogsTheFailure()
         {
             string log = Path.Combine(Application.StartupPath, "log.dll");
-            File.WriteAllText(log, "");
+            File.Delete(log);
             Assert.False(clsDataBase.ExecuteQuery("INSERT INTO tblAttachFile (OwnerCode, FileName) VALUES (N'rollback', N'x')\nINSERT INTO NoSuchTable VALUES (1)",
                                                   Db.Connection().cnn));
             Assert.Equal(0, Db.Query("SELECT * FROM tblAttachFile WHERE OwnerCode = @p0", "rollback").Rows.Count);
             Assert.Contains("NoSuchTable", File.ReadAllText(log));
             Assert.Equal(0, clsDataBase.FillDataTable("SELECT * FROM NoSuchTable", Db.Connection().cnn).Rows.Count);
+            Assert.Contains("INSERT INTO NoSuchTable", File.ReadAllText(log));
             Assert.Contains("SELECT * FROM NoSuchTable", File.ReadAllText(log));
             File.Delete(log);
         }
@@ -52,6 +53,8 @@ namespace Tests
         [Theory]
         [InlineData("Violation of PRIMARY KEY constraint 'PK_x'.", "کد تکراری می باشد")]
         [InlineData("Cannot open database \"x\" requested by the login.", "امکان باز شدن پایگاه داده وجود ندارد")]
+        [InlineData("ExecuteNonQuery requires an open and available Connection.", "اجرای پرس و جو نیاز یه یک اتصال باز دارد")]
+        [InlineData("Incorrect syntax near 'x'.", "خطا ...")]
         [InlineData("short", "خطا")]
         public void ErrReporterShowsThePersianMessageOfAKnownError(string error, string shown)
         {

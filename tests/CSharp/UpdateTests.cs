@@ -35,6 +35,16 @@ namespace Tests
         }
 
         [Fact]
+        public void UpdateSystemReturnsTheErrorOfADamagedPackage()
+        {
+            byte[] damaged = { 1, 2, 3 };
+            Db.AddUpdate("S15D", damaged);
+            string message, ids;
+            Assert.Equal(clsProject.status.Error, clsProject.UpdateSystem(Db.Store("S15D", "R15D"), out message, out ids));
+            Assert.Equal(Record.Exception(() => new System.IO.Compression.ZipArchive(new MemoryStream(damaged))).Message, message);
+        }
+
+        [Fact]
         public void APackageHoldingGlobalClassIsHandedToAppInterfaceSoftware()
         {
             int id = Db.AddUpdate("S15H", Files.Zip("GlobalClass.dll"));

@@ -41,7 +41,7 @@ namespace GlobalClass
                     cmm.Transaction.Rollback();
                     cnn.Close();
 
-                    System.IO.File.WriteAllText(System.Windows.Forms.Application.StartupPath  + "/log.dll", System.IO.File.ReadAllText(Application.StartupPath + "/log.dll") + "\n----[;lll---------\n" + ex.Message + "\n" + StrCmm);
+                    System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath  + "/log.dll", "\n----[;lll---------\n" + ex.Message + "\n" + StrCmm);
                 }
                 catch { }
                 return false;
@@ -78,14 +78,14 @@ namespace GlobalClass
                     Twins.MessageBox.Show("رشته اتصال موجود نمی باشد", "سیستم مدیریت بیمارستان ها", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1);
                     break;
 
-                case "executenonquery ne":
+                case "executenonquery re":
                     Twins.MessageBox.Show("اجرای پرس و جو نیاز یه یک اتصال باز دارد", "سیستم مدیریت بیمارستان ها", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1);
                     break;
 
                 case "executereader requ":
                     Twins.MessageBox.Show("اجرای پرس و جو نیاز یه یک اتصال باز دارد", "سیستم مدیریت بیمارستان ها", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1);
                     break;
-                case "incorrect syntax r":
+                case "incorrect syntax n":
                     Twins.MessageBox.Show("خطا ...", "سیستم مدیریت بیمارستان ها", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1);
                     break;
                 case "line 1: incorrect ":
@@ -127,7 +127,7 @@ namespace GlobalClass
             {
                 try
                 {
-                    System.IO.File.WriteAllText(Application.StartupPath + "/log.dll", System.IO.File.ReadAllText(Application.StartupPath + "/log.dll") + "\n-------------\n" + Ex.Message + "\n" + StrCmm);
+                    System.IO.File.AppendAllText(Application.StartupPath + "/log.dll", "\n-------------\n" + Ex.Message + "\n" + StrCmm);
                 }
                 catch { }
             }

@@ -307,6 +307,7 @@ WHERE        ([FileRep].[TBL_UpdateHeader].UpdateHeaderID IN (SELECT        TBL_
         public static status UpdateSystem(clsStore store, out string Message, out string UpdateIds, bool OverWrite = false)
         {
             status Ret = status.None;
+            string ErrorMessage = "";
             UpdateIds = "";
             try
             {
@@ -392,7 +393,13 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                             File.Delete(FileN);
                         Ret = status.Error;
                         Message = ex.Message;
+                        ErrorMessage = ex.Message;
                     }
+                }
+                if (Ret == status.Error)
+                {
+                    Message = ErrorMessage;
+                    return status.Error;
                 }
                 if (Ret == status.UpdatedNow)
                 {
