@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.IO;
+using System.IO.Compression;
 using System.Linq;
 using System.Reflection;
 using System.Threading;
@@ -41,7 +42,7 @@ namespace Tests
             Db.AddUpdate("S15D", damaged);
             string message, ids;
             Assert.Equal(clsProject.status.Error, clsProject.UpdateSystem(Db.Store("S15D", "R15D"), out message, out ids));
-            Assert.Equal(Record.Exception(() => new System.IO.Compression.ZipArchive(new MemoryStream(damaged))).Message, message);
+            Assert.Equal(Record.Exception(() => new ZipArchive(new MemoryStream(damaged))).Message, message);
         }
 
         [Fact]
