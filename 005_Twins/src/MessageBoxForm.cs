@@ -290,6 +290,9 @@ namespace Twins
             Form1_Load(null, null);
 
             pnlButtons = pnlButtons1;
+            Controls.Remove(pnlButtons2);
+            Controls.Remove(pnlButtons3);
+            Controls.Remove(pnlButtons4);
             // Centres the button panel on the text panel. For example, panel1 width 426 and
             // pnlButtons1 width 119 give X = 153.
             int X = (panel1.Width - pnlButtons.Width)/2;
@@ -325,6 +328,9 @@ namespace Twins
             Form1_Load(null, null);
 
             pnlButtons = pnlButtons1;
+            Controls.Remove(pnlButtons2);
+            Controls.Remove(pnlButtons3);
+            Controls.Remove(pnlButtons4);
             int X = (panel1.Width - pnlButtons.Width)/2;
             int Y = panel1.Height - 20;
             pnlButtons.Location = new Point(X, Y);
@@ -349,6 +355,9 @@ namespace Twins
             Form1_Load(null, null);
 
             pnlButtons = pnlButtons1;
+            Controls.Remove(pnlButtons2);
+            Controls.Remove(pnlButtons3);
+            Controls.Remove(pnlButtons4);
             int X = (panel1.Width - pnlButtons.Width)/2;
             int Y = panel1.Height - 20;
             pnlButtons.Location = new Point(X, Y);
@@ -372,22 +381,39 @@ namespace Twins
             Text = caption;
             Form1_Load(null, null);
 
-            // AbortRetryIgnore and RetryCancel match no case, so pnlButtons stays the empty panel
-            // created in InitializeComponent.
+            // AbortRetryIgnore and RetryCancel take the button set with as many buttons.
             switch (buttons)
             {
                 case MessageBoxButtons.OK:
                     pnlButtons = pnlButtons1;
+                    Controls.Remove(pnlButtons2);
+                    Controls.Remove(pnlButtons3);
+                    Controls.Remove(pnlButtons4);
                     break;
                 case MessageBoxButtons.OKCancel:
                     pnlButtons = pnlButtons2;
+                    Controls.Remove(pnlButtons1);
+                    Controls.Remove(pnlButtons3);
+                    Controls.Remove(pnlButtons4);
                     break;
                 case MessageBoxButtons.YesNo:
                     pnlButtons = pnlButtons3;
+                    Controls.Remove(pnlButtons1);
+                    Controls.Remove(pnlButtons2);
+                    Controls.Remove(pnlButtons4);
                     break;
                 case MessageBoxButtons.YesNoCancel:
                     pnlButtons = pnlButtons4;
+                    Controls.Remove(pnlButtons1);
+                    Controls.Remove(pnlButtons2);
+                    Controls.Remove(pnlButtons3);
                     break;
+                case MessageBoxButtons.AbortRetryIgnore:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.YesNoCancel;
+                case MessageBoxButtons.RetryCancel:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.OKCancel;
             }
 
             int X = (panel1.Width - pnlButtons.Width)/2;
@@ -417,16 +443,34 @@ namespace Twins
             {
                 case MessageBoxButtons.OK:
                     pnlButtons = pnlButtons1;
+                    Controls.Remove(pnlButtons2);
+                    Controls.Remove(pnlButtons3);
+                    Controls.Remove(pnlButtons4);
                     break;
                 case MessageBoxButtons.OKCancel:
                     pnlButtons = pnlButtons2;
+                    Controls.Remove(pnlButtons1);
+                    Controls.Remove(pnlButtons3);
+                    Controls.Remove(pnlButtons4);
                     break;
                 case MessageBoxButtons.YesNo:
                     pnlButtons = pnlButtons3;
+                    Controls.Remove(pnlButtons1);
+                    Controls.Remove(pnlButtons2);
+                    Controls.Remove(pnlButtons4);
                     break;
                 case MessageBoxButtons.YesNoCancel:
                     pnlButtons = pnlButtons4;
+                    Controls.Remove(pnlButtons1);
+                    Controls.Remove(pnlButtons2);
+                    Controls.Remove(pnlButtons3);
                     break;
+                case MessageBoxButtons.AbortRetryIgnore:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.YesNoCancel;
+                case MessageBoxButtons.RetryCancel:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.OKCancel;
             }
 
             // Error and Stop share Hand's value, Information shares Asterisk's and Warning shares
@@ -468,8 +512,7 @@ namespace Twins
         }
 
         /// <summary>
-        /// Only from this overload on are the unused button panels removed and a default button
-        /// applied.
+        /// Only from this overload on is a default button applied.
         /// </summary>
         public MessageBoxForm(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon Icons,
                               MessageBoxDefaultButton DefaultButton)
@@ -560,6 +603,12 @@ namespace Twins
                     }
 
                     break;
+                case MessageBoxButtons.AbortRetryIgnore:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.YesNoCancel;
+                case MessageBoxButtons.RetryCancel:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.OKCancel;
             }
 
             switch (Icons)
@@ -684,6 +733,12 @@ namespace Twins
                     }
 
                     break;
+                case MessageBoxButtons.AbortRetryIgnore:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.YesNoCancel;
+                case MessageBoxButtons.RetryCancel:
+                    RelabelButtons(buttons);
+                    goto case MessageBoxButtons.OKCancel;
             }
             // An IconCollection outside the listed members leaves pbIcon without an image.
             switch (IconCollection)
@@ -824,6 +879,29 @@ namespace Twins
             }
             catch
             {
+            }
+        }
+
+        /// <summary>
+        /// AbortRetryIgnore and RetryCancel have no button set of their own, so the set with as many
+        /// buttons takes their texts and results: Yes/No/Cancel becomes Abort/Retry/Ignore and
+        /// OK/Cancel becomes Retry/Cancel.
+        /// </summary>
+        private void RelabelButtons(MessageBoxButtons buttons)
+        {
+            if (buttons == MessageBoxButtons.AbortRetryIgnore)
+            {
+                btnYes4.Text = "لغو";
+                btnYes4.DialogResult = DialogResult.Abort;
+                btnNo4.Text = "تکرار";
+                btnNo4.DialogResult = DialogResult.Retry;
+                btnCancel4.Text = "نادیده";
+                btnCancel4.DialogResult = DialogResult.Ignore;
+            }
+            else
+            {
+                btnOk2.Text = "تکرار";
+                btnOk2.DialogResult = DialogResult.Retry;
             }
         }
 

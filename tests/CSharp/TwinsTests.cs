@@ -35,9 +35,26 @@ namespace Tests
         [InlineData(MessageBoxButtons.YesNo, MessageBoxDefaultButton.Button1, DialogResult.Yes)]
         [InlineData(MessageBoxButtons.YesNoCancel, MessageBoxDefaultButton.Button2, DialogResult.No)]
         [InlineData(MessageBoxButtons.YesNoCancel, MessageBoxDefaultButton.Button3, DialogResult.Cancel)]
+        [InlineData(MessageBoxButtons.AbortRetryIgnore, MessageBoxDefaultButton.Button2, DialogResult.Retry)]
         public void EnterPressesTheDefaultButtonAndShowReturnsIt(MessageBoxButtons buttons, MessageBoxDefaultButton button, DialogResult expected)
         {
             Assert.Equal(expected, Ui.Answer(() => MessageBox.Show("?", "", buttons, MessageBoxIcon.Question, button)));
+        }
+
+        [Theory]
+        [InlineData(MessageBoxButtons.AbortRetryIgnore, 3)]
+        [InlineData(MessageBoxButtons.RetryCancel, 2)]
+        public void TheBoxHoldsOnlyTheAskedButtonsAndShowReturnsThePressedOne(MessageBoxButtons buttons, int count)
+        {
+            Button[] shown = null;
+            var result = Ui.Answer(() => MessageBox.Show("1\n2\n3\n4\n5\n6\n7", "", buttons), f =>
+            {
+                shown = f.Controls.OfType<Panel>().SelectMany(p => p.Controls.OfType<Button>()).ToArray();
+                var retry = shown.FirstOrDefault(b => b.DialogResult == DialogResult.Retry);
+                if (retry == null) f.Close(); else retry.PerformClick();
+            });
+            Assert.Equal(count, shown.Length);
+            Assert.Equal(DialogResult.Retry, result);
         }
 
         [Fact]
