@@ -449,25 +449,15 @@ namespace GlobalClass
             {
                 get
                 {
-                    int remainder;
-                    // Treats a year as leap when year mod 4 is 3. For example, 1395 counts as
-                    // leap.
-                    int division = Math.DivRem(Year, 4, out remainder);
-                    if (remainder == 3)
-                        return true;
-                    else
-                        return false;
+                    // The Persian calendar's own rule, which mod 4 only approximates: 1395 and
+                    // 1370 are leap, 1407 is not.
+                    return new System.Globalization.PersianCalendar().IsLeapYear(Year);
                 }
             }
 
             public bool IsLeapYear(int Year)
             {
-                int remainder;
-                int division = Math.DivRem(Year, 4, out remainder);
-                if (remainder == 3)
-                    return true;
-                else
-                    return false;
+                return new System.Globalization.PersianCalendar().IsLeapYear(Year);
             }
 
             /// <summary>
@@ -569,7 +559,7 @@ namespace GlobalClass
                 // up to 30 in a leap year, 29 otherwise.
                 if (Day < 1)
                     return false;
-                else if (Year < 1280 && Year > 1500)
+                else if (Year < 1280 || Year > 1500)
                     return false;
                 else if (Month <= 6 && Day > 31)
                     return false;
@@ -592,7 +582,7 @@ namespace GlobalClass
             {
                 if (Day < 1)
                     return false;
-                else if (Year < 1280 && Year > 1500)
+                else if (Year < 1280 || Year > 1500)
                     return false;
                 else if (Month <= 6 && Day > 31)
                     return false;

@@ -61,6 +61,9 @@ namespace Tests
             var date = new clsDate();
             Assert.True(clsDate.ChkDate("1395/12/30"));
             Assert.False(clsDate.ChkDate("1396/12/30"));
+            Assert.True(clsDate.ChkDate("1370/12/30"));
+            Assert.False(clsDate.ChkDate("1407/12/30"));
+            Assert.Equal("1370/12/30", clsDate.SetDate(new DateTime(1992, 3, 20)).Date);
             Assert.False(clsDate.ChkDate("1400/07/31"));
             Assert.False(clsDate.ChkDate("1200/01/01"));
             Assert.True(date.IsLeapYear(1399));
