@@ -58,12 +58,10 @@ namespace GlobalClass
                 {
                     dc.Transaction.Rollback();
                     cnn.Close();
-                    // Appends by reading the whole log and writing it back. If log.dll does not
-                    // exist yet, ReadAllText throws, the inner catch swallows it and nothing is
-                    // logged.
-                    System.IO.File.WriteAllText(System.Windows.Forms.Application.StartupPath + "/log.dll", System.IO.File.ReadAllText(System.Windows.Forms.Application.StartupPath + "/log.dll") + "\n----[;lll---------\n" + ex.Message + "\n" + StrCmm);
+                    // Appends to the log, creating log.dll on the first failure.
+                    System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath + "/log.dll", "\n----[;lll---------\n" + ex.Message + "\n" + StrCmm);
                 }
-                catch { }
+                catch { cnn.Close(); }
                 // False means the command was rolled back, or the rollback itself failed. The
                 // exception is never rethrown.
                 return false;
@@ -96,13 +94,13 @@ namespace GlobalClass
                 case "the connectionstri":
                     Twins.MessageBox.Show("رشته اتصال موجود نمی باشد", "سیستم مدیریت بیمارستان ها", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
                     break;
-                case "executenonquery ne":
+                case "executenonquery re":
                     Twins.MessageBox.Show("اجرای پرس و جو نیاز یه یک اتصال باز دارد", "سیستم مدیریت بیمارستان ها", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
                     break;
                 case "executereader requ":
                     Twins.MessageBox.Show("اجرای پرس و جو نیاز یه یک اتصال باز دارد", "سیستم مدیریت بیمارستان ها", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
                     break;
-                case "incorrect syntax r":
+                case "incorrect syntax n":
                     Twins.MessageBox.Show("خطا ...", "سیستم مدیریت بیمارستان ها", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
                     break;
                 case "line 1: incorrect ":
@@ -124,8 +122,8 @@ namespace GlobalClass
             }
         }
         /// <summary>
-        /// Returns an empty table on any failure. The error is only logged, so callers cannot tell
-        /// "no rows" from "query failed". The connection must be closed on entry.
+        /// Returns null on any failure, after logging the error, so callers can tell "no rows" from
+        /// "query failed". The connection must be closed on entry.
         /// </summary>
         public static DataTable FillDataTable(string StrCmm, SqlConnection cnn)
         {
@@ -140,9 +138,10 @@ namespace GlobalClass
             }
             catch (Exception ex)
             {
+                dt = null;
                 try
                 {
-                    System.IO.File.WriteAllText(System.Windows.Forms.Application.StartupPath + "/log.dll", System.IO.File.ReadAllText(System.Windows.Forms.Application.StartupPath + "/log.dll") + "\n-------------\n" + ex.Message + "\n" + StrCmm);
+                    System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath + "/log.dll", "\n-------------\n" + ex.Message + "\n" + StrCmm);
                 }
                 catch { }
             }

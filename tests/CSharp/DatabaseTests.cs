@@ -44,7 +44,7 @@ namespace Tests
                                                   Db.Connection().cnn));
             Assert.Equal(0, Db.Query("SELECT * FROM tblAttachFile WHERE OwnerCode = @p0", "rollback").Rows.Count);
             Assert.Contains("NoSuchTable", File.ReadAllText(log));
-            Assert.Equal(0, clsDataBase.FillDataTable("SELECT * FROM NoSuchTable", Db.Connection().cnn).Rows.Count);
+            Assert.Null(clsDataBase.FillDataTable("SELECT * FROM NoSuchTable", Db.Connection().cnn));
             Assert.Contains("INSERT INTO NoSuchTable", File.ReadAllText(log));
             Assert.Contains("SELECT * FROM NoSuchTable", File.ReadAllText(log));
             File.Delete(log);

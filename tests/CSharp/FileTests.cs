@@ -29,6 +29,7 @@ namespace Tests
             Assert.Equal(new[] { "a.txt", ".txt" }, new[] { same.StoreFullName.Name, same.StoreFullName.Extension });
             File.SetLastWriteTime(Path.Combine(store, "a.txt"), new DateTime(2020, 1, 1));
             Assert.True(new clsFileStoreServer(Path.Combine(server, "a.txt"), Path.Combine(store, "a.txt")).Change);
+            Assert.True(new clsFileStoreServer(Path.Combine(server, "a.txt"), Path.Combine(Files.NewFolder(), "a.txt")).Change);
         }
 
         [Fact]

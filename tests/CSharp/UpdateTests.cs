@@ -14,6 +14,9 @@ namespace Tests
     /// <summary>The automatic update: clsProject.UpdateSystem and its hand-over to appInterfaceSoftware.</summary>
     public class UpdateTests
     {
+        private static readonly MethodInfo AppInterfaceSoftware =
+            Assembly.LoadFrom(Path.Combine(Application.StartupPath, "..", "..", "..", "bin", "appInterfaceSoftware.exe")).EntryPoint;
+
         private static string[] WaitForArguments(string record)
         {
             for (int i = 0; i < 100 && !File.Exists(record); i++) Thread.Sleep(100);
@@ -88,7 +91,7 @@ namespace Tests
             int id = Db.AddUpdate("S22", Files.Zip("aif22/appAutomaticUpdate.exe"));
             string record = Path.Combine(Files.NewFolder(), "arguments");
             string program = Files.FakeProgram("appAutomaticUpdate.exe", record);
-            MethodInfo main = Assembly.LoadFrom(Path.Combine(Application.StartupPath, "..", "..", "..", "bin", "appInterfaceSoftware.exe")).EntryPoint;
+            MethodInfo main = AppInterfaceSoftware;
             try
             {
                 Ui.Answer(() => main.Invoke(null, new object[] { new string[] { "(" + id + ")", "S22" } }));
@@ -105,6 +108,44 @@ namespace Tests
             Assert.Equal(1, Convert.ToInt32(Db.Query("SELECT Status FROM FileRep.TBL_UpdateStore WHERE UpdateID = @p0", id).Rows[0][0]));
             DataRow register = Db.Query("SELECT r.* FROM FileRep.TBL_UpdateRegister r JOIN FileRep.TBL_UpdateStore s ON s.UpdateStoreID = r.UpdateStoreID WHERE s.UpdateID = @p0", id).Rows[0];
             Assert.Equal(new object[] { "R22", 1, "Successful" }, new[] { register["RegisterID"], register["Status"], register["MessageLog"] });
+        }
+
+        [Fact]
+        public void AppInterfaceSoftwareTriesAgainUntilThePackageArrives()
+        {
+            int id = Db.AddUpdate("S22L", Files.Zip("aif22l/data.txt"));
+            Db.Exec("UPDATE FileRep.TBL_UpdateAttachFile SET UpdateID = @p0 WHERE UpdateID = @p1", -id, id);
+            var arrives = new Thread(() => { Thread.Sleep(1500); Db.Exec("UPDATE FileRep.TBL_UpdateAttachFile SET UpdateID = @p0 WHERE UpdateID = @p1", id, -id); });
+            string program = Files.FakeProgram("appAutomaticUpdate.exe", Path.Combine(Files.NewFolder(), "arguments"));
+            try
+            {
+                arrives.Start();
+                Ui.Answer(() => AppInterfaceSoftware.Invoke(null, new object[] { new[] { "(" + id + ")", "S22L", "R22L", Db.Connection().cnn.ConnectionString, "[{\"UpdateHeaderID\":\"" + id + "\"}]" } }));
+                Assert.Contains("عملیات بروزرسانی با موفقیت انجام شد", Ui.Shown.Single());
+            }
+            finally
+            {
+                File.Delete(program);
+            }
+            Assert.Equal("content of aif22l/data.txt", File.ReadAllText(Path.Combine(Application.StartupPath, "aif22l", "data.txt")));
+        }
+
+        [Fact]
+        public void AppInterfaceSoftwareWithoutItsDatabaseEndsOnTheFailureMessageAlone()
+        {
+            string program = Files.FakeProgram("appAutomaticUpdate.exe", Path.Combine(Files.NewFolder(), "arguments"));
+            FieldInfo timeOut = AppInterfaceSoftware.DeclaringType.GetField("TimeOut", BindingFlags.NonPublic | BindingFlags.Static);
+            try
+            {
+                // Two seconds in, the 40 seconds that the program waits are taken as passed.
+                using (new System.Threading.Timer(_ => timeOut.SetValue(null, 40), null, 2000, Timeout.Infinite))
+                    Ui.Answer(() => AppInterfaceSoftware.Invoke(null, new object[] { new[] { "(1)", "S22N", "R22N", "Data Source=127.0.0.1,1;User ID=sa;Password=sa;Connect Timeout=1", "[{\"UpdateHeaderID\":\"1\"}]" } }));
+                Assert.Contains("عملیات بروزرسانی ناموفق به پایان رسید", Ui.Shown.Single());
+            }
+            finally
+            {
+                File.Delete(program);
+            }
         }
     }
 }

@@ -62,7 +62,7 @@ namespace GlobalClass
                 if (WindowsAuthentication)
                     return new SqlConnection(@"Data Source=" + Server + ";Initial Catalog=" + DataBase + ";Integrated Security=True;Application Name=AutomaticUpdate");
                 else
-                    return new SqlConnection(@"Data Source=" + Server + ";Initial Catalog=" + DataBase + ";User ID=" + UserId + ";Password=" + Password+ ";Application Name=AutomaticUpdate");
+                    return new SqlConnection(new SqlConnectionStringBuilder { DataSource = Server, InitialCatalog = DataBase, UserID = UserId, Password = Password, ApplicationName = "AutomaticUpdate" }.ConnectionString);
             }
 
         }

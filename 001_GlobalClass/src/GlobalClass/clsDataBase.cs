@@ -43,7 +43,7 @@ namespace GlobalClass
 
                     System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath  + "/log.dll", "\n----[;lll---------\n" + ex.Message + "\n" + StrCmm);
                 }
-                catch { }
+                catch { cnn.Close(); }
                 return false;
             }
 
@@ -125,6 +125,7 @@ namespace GlobalClass
             }
             catch (Exception Ex)
             {
+                dtb = null;
                 try
                 {
                     System.IO.File.AppendAllText(Application.StartupPath + "/log.dll", "\n-------------\n" + Ex.Message + "\n" + StrCmm);

@@ -36,7 +36,7 @@ namespace GlobalClass
       public clsFileInfo (string FullName)
         {
             fi = new System.IO.FileInfo(FullName);
-            fvi = System.Diagnostics.FileVersionInfo.GetVersionInfo(FullName);
+            fvi = File.Exists(FullName) ? System.Diagnostics.FileVersionInfo.GetVersionInfo(FullName) : null;
         }
         public string FullName
         {
@@ -44,16 +44,16 @@ namespace GlobalClass
             set 
             {
                 fi = new System.IO.FileInfo(value);
-                fvi = System.Diagnostics.FileVersionInfo.GetVersionInfo(value);
+                fvi = File.Exists(value) ? System.Diagnostics.FileVersionInfo.GetVersionInfo(value) : null;
             }
         }
         public string Name { get { return fileinfo.Name; } }
         public string Extension { get { return fileinfo.Extension ?? ""; } }
         public DateTime LastWriteTime { get { return fileinfo.LastWriteTime; } }
 
-        public string CompanyName { get { return fileversioninfo.CompanyName ?? ""; } }
-        public string FileVersion { get { return fileversioninfo.FileVersion ?? ""; } }
-   public string Comments { get { return fileversioninfo.Comments ?? ""; } }
+        public string CompanyName { get { return fileversioninfo?.CompanyName ?? ""; } }
+        public string FileVersion { get { return fileversioninfo?.FileVersion ?? ""; } }
+   public string Comments { get { return fileversioninfo?.Comments ?? ""; } }
 
    public bool Equals(clsFileInfo other)
    {

@@ -47,6 +47,7 @@ namespace appInterfaceSoftware
                  foreach(var process in processes)  process.Kill();
                   }catch{}
                 string MessageError = "";
+                Status = clsProject.status.None;
                 
                 DataTable dtFile = clsDataBase.FillDataTable(
                     @"SELECT UpdateAttachFileId, UpdateId, FileName, Extension, SourcePath, DestPath, FileData, SaveDate, SaveTime, UserId, HostName, UserName FROM            [FileRep].[TBL_UpdateAttachFile] WHERE        (UpdateId IN " + UpdateStoreIDList + ") ORDER BY UpdateAttachFileId DESC"
@@ -57,7 +58,7 @@ namespace appInterfaceSoftware
                     MessageError = "فایلی جهت به روزرسانی وجود ندارد";
                     Status = clsProject.status.Error;
                 }
-                for (int i = 0; i < dtFile.Rows.Count; i++)
+                for (int i = 0; dtFile != null && i < dtFile.Rows.Count; i++)
                 {
                     try
                     {
@@ -81,7 +82,7 @@ namespace appInterfaceSoftware
                                 if(Status!= clsProject.status.Error) 
                                 Status = clsProject.status.UpdatedNow;
                             }
-                            else throw new Exception("دسترسی به پوشه " +DestPath + " وجود ندارد.");
+                            else { File.Delete(FileUpdate); throw new Exception("دسترسی به پوشه " +DestPath + " وجود ندارد."); }
                         }
                         if (File.Exists(FileUpdate)) File.Delete(FileUpdate);
                     }
