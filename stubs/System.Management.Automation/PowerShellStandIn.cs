@@ -104,7 +104,7 @@ namespace System.Management.Automation.Runspaces
         }
     }
 
-    public sealed class Runspace
+    public sealed class Runspace : IDisposable
     {
         private readonly WSManConnectionInfo connection;
 
@@ -131,6 +131,11 @@ namespace System.Management.Automation.Runspaces
                 }
             throw new PSRemotingTransportException("Connecting to remote server " + computer +
                 " failed: Access is denied.");
+        }
+
+        public void Dispose()
+        {
+            IsOpen = false;
         }
     }
 }

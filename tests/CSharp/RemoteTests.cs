@@ -12,6 +12,17 @@ namespace Tests
     {
         private static readonly Account[] Accounts = { new Account("a", "1"), new Account("b", "2"), new Account("c", "3") };
 
+        private class Project : clsProject
+        {
+            public string UserName => GetLoggedInUsername();
+        }
+
+        [Fact]
+        public void GetLoggedInUsernameGivesTheDesktopsUser()
+        {
+            Assert.Equal(Environment.UserName, new Project().UserName);
+        }
+
         [Fact]
         public void ExecuteCommandRunsTheCommandThroughCmdAndReturnsItsOutput()
         {

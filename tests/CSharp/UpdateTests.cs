@@ -63,6 +63,7 @@ namespace Tests
                 Assert.Equal(new[] { "(" + id + ")", "S15H", "R15H" }, arguments.Take(3));
                 Assert.Contains("Data Source=" + Db.Server, arguments[3]);
                 Assert.Equal(id.ToString(), clsProject.JSONToDataTable(arguments[4]).Rows[0]["UpdateHeaderID"]);
+                Assert.Equal(clsProject.DataTableToJSONWithStringBuilder(clsProject.CheckNewVersion(Db.Store("S15H", "R15H"))), arguments[4]);
             }
             finally
             {

@@ -50,7 +50,9 @@ namespace GlobalClass
                 }
                 var runspace = PowerShell.Create();
                 runspace.Runspace = Runspace;
-                Result = runspace.AddScript(Script).Invoke();
+                using (Runspace)
+                using (runspace)
+                    Result = runspace.AddScript(Script).Invoke();
 
             }
             catch (Exception ex)
@@ -84,6 +86,7 @@ namespace GlobalClass
                 Connection.ComputerName = ComputerName;
                 Runspace Runspace = RunspaceFactory.CreateRunspace(Connection);
                 Runspace.Open();
+                using (Runspace)
                 using (PowerShell PowerShellInstance = PowerShell.Create())
                 {
                     PowerShellInstance.AddScript(Script);
@@ -123,8 +126,8 @@ namespace GlobalClass
                 // including an unreachable host, yields false.
                 Connection.Credential = new PSCredential(UserName, new NetworkCredential(UserName, Password).SecurePassword);
                 Connection.ComputerName = ComputerName;
-                Runspace Runspace = RunspaceFactory.CreateRunspace(Connection);
-                Runspace.Open();
+                using (Runspace Runspace = RunspaceFactory.CreateRunspace(Connection))
+                    Runspace.Open();
                 return true;
             }
 
@@ -148,10 +151,11 @@ namespace GlobalClass
                     process = new Process();
 
                     // cmdkey stores the credential under TERMSRV/<server> so that mstsc, started
-                    // next on the same Process object, can use it.
+                    // on the same Process object once cmdkey has finished, can use it.
                     process.StartInfo.FileName = Environment.ExpandEnvironmentVariables(@"%SystemRoot%\system32\cmdkey.exe");
                     process.StartInfo.Arguments = @"/generic:" + QuoteArgument("TERMSRV/" + Server) + " /user:" + QuoteArgument(account[i].UserName) + " /pass:" + QuoteArgument(account[i].Password);
                     process.Start();
+                    process.WaitForExit();
                     process.StartInfo.FileName = Environment.ExpandEnvironmentVariables(@"%SystemRoot%\system32\mstsc.exe");
                     process.StartInfo.Arguments = "/v " + QuoteArgument(Server);
                     process.Start();

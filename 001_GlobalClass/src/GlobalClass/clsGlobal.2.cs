@@ -300,7 +300,7 @@ WHERE        ([FileRep].[TBL_UpdateHeader].UpdateHeaderID IN (SELECT        TBL_
         {
             string name1 = System.Security.Principal.WindowsIdentity.GetCurrent().Name;
             string s1 = System.Environment.UserName;
-            string ss1 = System.Web.HttpContext.Current.User.Identity.Name;
+            string ss1 = System.Web.HttpContext.Current?.User.Identity.Name ?? s1;
             string ss2 = System.Windows.Forms.SystemInformation.UserName;
             return ss1;
         }
@@ -365,7 +365,7 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                                     string ss = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName;
                                     string conString = clsDataBase.cnnStore.cnn.ConnectionString;
                                     startInfo.Verb = "runas";
-                                    startInfo.Arguments = "\"" + UpdateIds + "\" \"" + store.StoreNumber + "\" \"" + store.RegisterId + "\" \"" + conString + "\" \"" + DataTableToJSONWithStringBuilder(NewVersions) + "\"";
+                                    startInfo.Arguments = "\"" + UpdateIds + "\" \"" + store.StoreNumber + "\" \"" + store.RegisterId + "\" \"" + conString + "\" \"" + DataTableToJSONWithStringBuilder(NewVersions).Replace("\"", "\\\"") + "\"";
                                     System.Diagnostics.Process.Start(startInfo);
                                     Application.Exit();
                                     Message = "به روز رسانی برنامه جاری";
@@ -566,6 +566,7 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                 return false;
             }
             System.Xml.XmlReader reader = System.Xml.XmlReader.Create(FileName);
+            using (reader)
             while (reader.Read())
                 if (reader.Name.ToUpper() == "ADD" && reader.HasAttributes)
                 {

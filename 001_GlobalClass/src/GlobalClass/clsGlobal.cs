@@ -88,7 +88,8 @@ namespace GlobalClass
             p.StandardInput.WriteLine(command);
             p.StandardInput.Flush();
             p.StandardInput.Close();
-            return p.StandardOutput.ReadToEnd();
+            using (p)
+                return p.StandardOutput.ReadToEnd();
         }
         public static bool DateTime(string IP, ref string message, Account[] account = null)
         {
