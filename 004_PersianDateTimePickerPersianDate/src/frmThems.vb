@@ -220,16 +220,34 @@ Public Class frmThems
     Public Function Open() As clsTheme
         Dim objb As New BinaryFormatter
         Dim ofd As New OpenFileDialog
+        objb.Binder = New ThemeBinder()
 
         ofd.Filter = "Themes Persian Calender(*.thm)|*.thm"
         If (ofd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            Dim obj As New System.IO.FileStream(ofd.FileName, FileMode.Open, FileAccess.Read)
-            Open = CType(objb.Deserialize(obj), clsTheme)
-            obj.Close()
+            Try
+                Using obj As New System.IO.FileStream(ofd.FileName, FileMode.Open, FileAccess.Read)
+                    Open = CType(objb.Deserialize(obj), clsTheme)
+                End Using
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+                Open = Nothing
+            End Try
         Else
             Open = Nothing
         End If
     End Function
+
+    ''' <summary>Lets a theme file hold only what Save writes: a clsTheme, its colours and its picture.</summary>
+    Private Class ThemeBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each allowed As Type In {GetType(clsTheme), GetType(Color), GetType(Bitmap)}
+                If allowed.FullName = typeName Then Return allowed
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("A theme file cannot hold " & typeName & ".")
+        End Function
+    End Class
 
     Private Sub l41_ForeColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l41.ForeColorChanged, l40.ForeColorChanged, l39.ForeColorChanged, l31.ForeColorChanged, l32.ForeColorChanged, l33.ForeColorChanged, l34.ForeColorChanged, l35.ForeColorChanged, l38.ForeColorChanged, l42.ForeColorChanged, l1.ForeColorChanged, l2.ForeColorChanged, l3.ForeColorChanged, l4.ForeColorChanged, l5.ForeColorChanged, l6.ForeColorChanged, l7.ForeColorChanged, l8.ForeColorChanged, l9.ForeColorChanged, l10.ForeColorChanged, l11.ForeColorChanged, l12.ForeColorChanged, l13.ForeColorChanged, l14.ForeColorChanged, l15.ForeColorChanged, l16.ForeColorChanged, l17.ForeColorChanged, l18.ForeColorChanged, l19.ForeColorChanged, l20.ForeColorChanged, l21.ForeColorChanged, l22.ForeColorChanged, l23.ForeColorChanged, l24.ForeColorChanged, l25.ForeColorChanged, l26.ForeColorChanged, l27.ForeColorChanged, l28.ForeColorChanged, l29.ForeColorChanged, l30.ForeColorChanged
         For index As Integer = 0 To Me.pnlMain.Controls.Count - 1

@@ -69,6 +69,32 @@ Public Class ThemeTests
         End Using
     End Sub
 
+    ''' <summary>Something else saved with a .thm name; it counts the times it is built from a file.</summary>
+    <Serializable>
+    Public Class NotATheme
+        Public Shared Built As Integer
+
+        <Runtime.Serialization.OnDeserialized>
+        Private Sub Deserialized(ByVal context As Runtime.Serialization.StreamingContext)
+            Built += 1
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub AFileThatHoldsNoThemeIsRefusedWithAMessage()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".thm")
+        Using stream As New FileStream(file, FileMode.Create)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(stream, New NotATheme())
+        End Using
+        Using frm As New frmThems()
+            frm.Show()
+            Answer(Sub() Find(Of Button)(frm, "btnOpen").PerformClick(), FileName(file))
+            Assert.Equal(2, Shown.Count)
+            Assert.Equal(0, NotATheme.Built)
+            Assert.Equal(Color.Khaki, Find(Of Control)(frm, "pnlHeder").BackColor)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SetColorReadsTheCalendarForm()
         Dim theme As New clsTheme("unknown")
