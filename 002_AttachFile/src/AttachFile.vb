@@ -190,7 +190,7 @@ Public Class AttachFile
             C.Open()
 
         Catch ex As Exception
-
+            Throw
         End Try
 
         If src.TrimStart().Substring(0, 6).ToUpper = "SELECT" Or src.TrimStart().Substring(0, 6).ToUpper = "Select" Or src.TrimStart().Substring(0, 6).ToUpper = "select" Then
@@ -203,6 +203,7 @@ Public Class AttachFile
 
             Catch ex As SqlException
                 C.Close()
+                Throw
             End Try
             C.Close()
 
@@ -213,6 +214,7 @@ Public Class AttachFile
 
             Catch ex As Exception
                 C.Close()
+                Throw
             End Try
             C.Close()
 
@@ -285,16 +287,19 @@ Public Class AttachFile
                 Dim con As New SqlConnection(StrCon1)
                 Dim cmdBlob As New SqlCommand(Str, con)
                 cmdBlob.CommandTimeout = 0
-                cmdBlob.Connection.Open()
-                cmdBlob.Parameters.Add("@attach", SqlDbType.VarBinary).Value = ImageBits
-                cmdBlob.Parameters.Add("@OwnerCode", SqlDbType.NVarChar).Value = OwnerCode
-                cmdBlob.Parameters.Add("@FileName", SqlDbType.NVarChar).Value = fi.Name
-                If fs.Length / 1024 < MaxSize * 1024 + 20 Then
+                Try
+                    cmdBlob.Connection.Open()
+                    cmdBlob.Parameters.Add("@attach", SqlDbType.VarBinary).Value = ImageBits
+                    cmdBlob.Parameters.Add("@OwnerCode", SqlDbType.NVarChar).Value = OwnerCode
+                    cmdBlob.Parameters.Add("@FileName", SqlDbType.NVarChar).Value = fi.Name
+                    If fs.Length / 1024 < MaxSize * 1024 + 20 Then
 
-                    cmdBlob.ExecuteNonQuery()
-                End If
-                cmdBlob.Connection.Close()
-                fs.Close()
+                        cmdBlob.ExecuteNonQuery()
+                    End If
+                Finally
+                    cmdBlob.Connection.Close()
+                    fs.Close()
+                End Try
 
 
             Next
@@ -320,16 +325,19 @@ Public Class AttachFile
                 Dim con As New SqlConnection(StrCon1)
                 Dim cmdBlob As New SqlCommand(Str, con)
                 cmdBlob.CommandTimeout = 0
-                cmdBlob.Connection.Open()
-                cmdBlob.Parameters.Add("@attach", SqlDbType.VarBinary).Value = ImageBits
-                cmdBlob.Parameters.Add("@OwnerCode", SqlDbType.NVarChar).Value = OwnerCode
-                cmdBlob.Parameters.Add("@FileName", SqlDbType.NVarChar).Value = fi.Name
-                If fs.Length / 1024 < MaxSize * 1024 + 20 Then
+                Try
+                    cmdBlob.Connection.Open()
+                    cmdBlob.Parameters.Add("@attach", SqlDbType.VarBinary).Value = ImageBits
+                    cmdBlob.Parameters.Add("@OwnerCode", SqlDbType.NVarChar).Value = OwnerCode
+                    cmdBlob.Parameters.Add("@FileName", SqlDbType.NVarChar).Value = fi.Name
+                    If fs.Length / 1024 < MaxSize * 1024 + 20 Then
 
-                    cmdBlob.ExecuteNonQuery()
-                End If
-                cmdBlob.Connection.Close()
-                fs.Close()
+                        cmdBlob.ExecuteNonQuery()
+                    End If
+                Finally
+                    cmdBlob.Connection.Close()
+                    fs.Close()
+                End Try
             End If
         Next
 
@@ -361,15 +369,18 @@ Public Class AttachFile
                 Dim con As New SqlConnection(StrCon1)
                 Dim cmdBlob As New SqlCommand(Str, con)
                 cmdBlob.CommandTimeout = 0
-                cmdBlob.Connection.Open()
-                cmdBlob.Parameters.Add("@attach", SqlDbType.VarBinary).Value = ImageBits
-                cmdBlob.Parameters.Add("@FileName", SqlDbType.NVarChar).Value = fi.Name
-                If fs.Length / 1024 < MaxSize * 1024 + 20 Then
+                Try
+                    cmdBlob.Connection.Open()
+                    cmdBlob.Parameters.Add("@attach", SqlDbType.VarBinary).Value = ImageBits
+                    cmdBlob.Parameters.Add("@FileName", SqlDbType.NVarChar).Value = fi.Name
+                    If fs.Length / 1024 < MaxSize * 1024 + 20 Then
 
-                    cmdBlob.ExecuteNonQuery()
-                End If
-                cmdBlob.Connection.Close()
-                fs.Close()
+                        cmdBlob.ExecuteNonQuery()
+                    End If
+                Finally
+                    cmdBlob.Connection.Close()
+                    fs.Close()
+                End Try
             End If
         Next
         UpdateItems = False
@@ -402,11 +413,11 @@ Public Class AttachFile
                 If Not TempFile.StartsWith(TempFolder.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                     Throw New IOException(TempFile)
                 End If
-                Dim fs As New IO.FileStream(TempFile, IO.FileMode.Create, IO.FileAccess.Write)
-                Dim Buffer(fs.Length) As Byte
-                Buffer = RelatedFiles.Rows(0)(3)
-                fs.Write(Buffer, 0, Buffer.Length - 1)
-                fs.Close()
+                Using fs As New IO.FileStream(TempFile, IO.FileMode.Create, IO.FileAccess.Write)
+                    Dim Buffer(fs.Length) As Byte
+                    Buffer = RelatedFiles.Rows(0)(3)
+                    fs.Write(Buffer, 0, Buffer.Length - 1)
+                End Using
 
                 System.Diagnostics.Process.Start(TempFile)
             End If

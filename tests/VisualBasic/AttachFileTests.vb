@@ -71,6 +71,10 @@ Public Class AttachFileTests
         Assert.Equal(".zip", List.Items(0).ImageKey)
         List.Items(0).Selected = True
         attach.tsbDel_Click(Nothing, EventArgs.Empty)
+        attach.TableFilesCode = "NoSuchColumn"
+        Assert.ThrowsAny(Of Exception)(Sub() attach.Save())
+        Assert.Equal(2, attach.QryResult("SELECT FileName FROM tblAttachFile").Rows.Count)
+        attach.TableFilesCode = "Code"
         attach.Save()
         Assert.Equal({"y.doc"}, attach.QryResult("SELECT FileName FROM tblAttachFile").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
     End Sub
