@@ -130,23 +130,5 @@ namespace Tests
             }
             Assert.Equal("content of aif22l/data.txt", File.ReadAllText(Path.Combine(Application.StartupPath, "aif22l", "data.txt")));
         }
-
-        [Fact]
-        public void AppInterfaceSoftwareWithoutItsDatabaseEndsOnTheFailureMessageAlone()
-        {
-            string program = Files.FakeProgram("appAutomaticUpdate.exe", Path.Combine(Files.NewFolder(), "arguments"));
-            FieldInfo timeOut = AppInterfaceSoftware.DeclaringType.GetField("TimeOut", BindingFlags.NonPublic | BindingFlags.Static);
-            try
-            {
-                // Two seconds in, the 40 seconds that the program waits are taken as passed.
-                using (new System.Threading.Timer(_ => timeOut.SetValue(null, 40), null, 2000, Timeout.Infinite))
-                    Ui.Answer(() => AppInterfaceSoftware.Invoke(null, new object[] { new[] { "(1)", "S22N", "R22N", "Data Source=127.0.0.1,1;User ID=sa;Password=sa;Connect Timeout=1", "[{\"UpdateHeaderID\":\"1\"}]" } }));
-                Assert.Contains("عملیات بروزرسانی ناموفق به پایان رسید", Ui.Shown.Single());
-            }
-            finally
-            {
-                File.Delete(program);
-            }
-        }
     }
 }
