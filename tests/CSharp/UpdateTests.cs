@@ -92,12 +92,11 @@ namespace Tests
             int id = Db.AddUpdate("S22", Files.Zip("aif22/appAutomaticUpdate.exe"));
             string record = Path.Combine(Files.NewFolder(), "arguments");
             string program = Files.FakeProgram("appAutomaticUpdate.exe", record);
-            MethodInfo main = AppInterfaceSoftware;
             try
             {
-                Ui.Answer(() => main.Invoke(null, new object[] { new string[] { "(" + id + ")", "S22" } }));
+                Ui.Answer(() => AppInterfaceSoftware.Invoke(null, new object[] { new string[] { "(" + id + ")", "S22" } }));
                 Assert.Empty(Ui.Shown);
-                Ui.Answer(() => main.Invoke(null, new object[] { new[] { "(" + id + ")", "S22", "R22", Db.Connection().cnn.ConnectionString, "[{\"UpdateHeaderID\":\"" + id + "\"}]" } }));
+                Ui.Answer(() => AppInterfaceSoftware.Invoke(null, new object[] { new[] { "(" + id + ")", "S22", "R22", Db.Connection().cnn.ConnectionString, "[{\"UpdateHeaderID\":\"" + id + "\"}]" } }));
                 Assert.Contains("عملیات بروزرسانی با موفقیت انجام شد", Ui.Shown.Single());
                 Assert.Equal(new[] { "restart", "appInterfaceSoftware" }, WaitForArguments(record));
             }
