@@ -48,11 +48,11 @@ namespace GlobalClass
                         }
                     }
                 }
-                var runspace = PowerShell.Create();
-                runspace.Runspace = Runspace;
+                var PowerShellInstance = PowerShell.Create();
+                PowerShellInstance.Runspace = Runspace;
                 using (Runspace)
-                using (runspace)
-                    Result = runspace.AddScript(Script).Invoke();
+                using (PowerShellInstance)
+                    Result = PowerShellInstance.AddScript(Script).Invoke();
 
             }
             catch (Exception ex)

@@ -67,28 +67,28 @@ namespace GlobalClass
             msg = "";
             try
             {
-                using (ZipArchive zipFiles = ZipFile.OpenRead(zipFile))
+                using (ZipArchive zip = ZipFile.OpenRead(zipFile))
                 {
                     string basePath = Path.GetFullPath(string.IsNullOrEmpty(extractPath) ? "." : extractPath);
                     if (!basePath.EndsWith(Path.DirectorySeparatorChar.ToString()))
                         basePath += Path.DirectorySeparatorChar;
-                    foreach (ZipArchiveEntry zipFiles1 in zipFiles.Entries)
+                    foreach (ZipArchiveEntry entry in zip.Entries)
                     {
                         try
                         {
-                            string destFile = Path.GetFullPath(Path.Combine(extractPath, zipFiles1.FullName));
+                            string destFile = Path.GetFullPath(Path.Combine(extractPath, entry.FullName));
                             if (!(destFile + Path.DirectorySeparatorChar).StartsWith(basePath, StringComparison.OrdinalIgnoreCase))
-                                throw new IOException("Entry " + zipFiles1.FullName + " is outside the target folder.");
+                                throw new IOException("Entry " + entry.FullName + " is outside the target folder.");
                             string destdir = (new FileInfo(destFile)).DirectoryName;
                             if (!Directory.Exists(extractPath))
                                 Directory.CreateDirectory(extractPath);
                             if (!Directory.Exists(destdir))
                                 Directory.CreateDirectory(destdir);
-                            if (zipFiles1.Name.Trim().Length == 0)
+                            if (entry.Name.Trim().Length == 0)
                             {
                                 continue;
                             }
-                            zipFiles1.ExtractToFile(destFile, OverWrite);
+                            entry.ExtractToFile(destFile, OverWrite);
                         }
                         catch (Exception ex1)
                         {
@@ -102,7 +102,7 @@ namespace GlobalClass
                             }
                         }
                     }
-                    zipFiles.Dispose();
+                    zip.Dispose();
                     File.Delete(zipFile);
                 }
 
@@ -267,7 +267,7 @@ namespace GlobalClass
         {
             string registerId = (Store.RegisterId ?? "").Replace("'", "''");
             string storeNumber = (Store.StoreNumber ?? "").Replace("'", "''");
-            DataTable Ret = clsDataBase.FillDataTable(@"SELECT        FileRep.TBL_UpdateHeader.UpdateHeaderID, FileRep.TBL_UpdateHeader.VersionNumber, FileRep.TBL_UpdateHeader.VersionDate, FileRep.TBL_UpdateHeader.Active, ISNULL(FileRep.TBL_UpdateStore.Status, 0) AS Status, 
+            return clsDataBase.FillDataTable(@"SELECT        FileRep.TBL_UpdateHeader.UpdateHeaderID, FileRep.TBL_UpdateHeader.VersionNumber, FileRep.TBL_UpdateHeader.VersionDate, FileRep.TBL_UpdateHeader.Active, ISNULL(FileRep.TBL_UpdateStore.Status, 0) AS Status, 
                          FileRep.TBL_UpdateStore.StoreNumber, TBL_UpdateRegister.Status AS StatusRegister
 FROM            FileRep.TBL_UpdateHeader INNER JOIN
                          FileRep.TBL_UpdateStore ON FileRep.TBL_UpdateHeader.UpdateHeaderID = FileRep.TBL_UpdateStore.UpdateID LEFT OUTER JOIN
@@ -276,7 +276,6 @@ FROM            FileRep.TBL_UpdateHeader INNER JOIN
                               WHERE        (RegisterID = N'" + registerId + @"')  AND (Status = 1) 
                               GROUP BY UpdateStoreID, Status ) AS TBL_UpdateRegister ON FileRep.TBL_UpdateStore.UpdateStoreID = TBL_UpdateRegister.UpdateStoreID
 WHERE        ([FileRep].[TBL_UpdateHeader].UpdateHeaderID IN (SELECT        TBL_Update_1.UpdateHeaderID FROM            [FileRep].[TBL_UpdateStore] AS TBL_UpdateStore_1 INNER JOIN [FileRep].[TBL_UpdateHeader] AS TBL_Update_1 ON TBL_UpdateStore_1.UpdateId = TBL_Update_1.UpdateHeaderID WHERE        (TBL_Update_1.Active = 1)  AND (TBL_UpdateStore_1.StoreNumber =  '" + storeNumber + @"'))) AND ([FileRep].[TBL_UpdateHeader].Active =1)  AND ([FileRep].[TBL_UpdateStore].StoreNumber = '" + storeNumber + @"')  ORDER BY UpdateHeaderID", clsDataBase.cnnStore.cnn);
-            return Ret;
         }
 
         private void PermissionGet(DirectoryInfo Source, DirectoryInfo Destination)
@@ -291,18 +290,14 @@ WHERE        ([FileRep].[TBL_UpdateHeader].UpdateHeaderID IN (SELECT        TBL_
 
         public static void PermissionSet(string Username, FileSystemRights Permission, AccessControlType Access, DirectoryInfo Destination)
         {
-            DirectorySecurity ds1 = Destination.GetAccessControl();
-            ds1.AddAccessRule(new FileSystemAccessRule(Username, Permission, Access));
-            Destination.SetAccessControl(ds1);
+            DirectorySecurity ds = Destination.GetAccessControl();
+            ds.AddAccessRule(new FileSystemAccessRule(Username, Permission, Access));
+            Destination.SetAccessControl(ds);
         }
 
         protected string GetLoggedInUsername()
         {
-            string name1 = System.Security.Principal.WindowsIdentity.GetCurrent().Name;
-            string s1 = System.Environment.UserName;
-            string ss1 = System.Web.HttpContext.Current?.User.Identity.Name ?? s1;
-            string ss2 = System.Windows.Forms.SystemInformation.UserName;
-            return ss1;
+            return System.Web.HttpContext.Current?.User.Identity.Name ?? System.Environment.UserName;
         }
         public static status UpdateSystem(clsStore store, out string Message, out string UpdateIds, bool OverWrite = false)
         {
@@ -340,7 +335,7 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                 }
                 for (int i = 0; i < UpdateInfo.Rows.Count; i++)
                 {
-                    string FileN = Application.StartupPath + "\\" + clsGlobal.GetDate(clsDataBase.cnnStore.cnn).Replace("/", "-") + " " + clsGlobal.GetTime(clsDataBase.cnnStore.cnn).Replace(":", "-") + ".zip";
+                    string FileUpdate = Application.StartupPath + "\\" + clsGlobal.GetDate(clsDataBase.cnnStore.cnn).Replace("/", "-") + " " + clsGlobal.GetTime(clsDataBase.cnnStore.cnn).Replace(":", "-") + ".zip";
                     try
                     {
                         Byte[] FileData = (byte[])UpdateInfo.Rows[i]["FileData"];
@@ -349,7 +344,7 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                             Message = "فایلهای به روزرسانی ناقص پیوست شده اند.";
                             return status.Error;
                         }
-                        using (FileStream fs = new FileStream(FileN, FileMode.Create, FileAccess.Write))
+                        using (FileStream fs = new FileStream(FileUpdate, FileMode.Create, FileAccess.Write))
                         {
                             fs.Write(FileData, 0, FileData.Length);
                             fs.Close();
@@ -358,11 +353,10 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                             {
                                 if (UpdateInfo.Rows[i]["UpdatedRegisterID"] == null || UpdateInfo.Rows[i]["UpdatedRegisterID"].ToString().Trim().Length == 0)
                                 {
-                                    if (File.Exists(FileN))
-                                        File.Delete(FileN);
+                                    if (File.Exists(FileUpdate))
+                                        File.Delete(FileUpdate);
 
                                     System.Diagnostics.ProcessStartInfo startInfo = new System.Diagnostics.ProcessStartInfo(Application.StartupPath + "\\appInterfaceSoftware.exe");
-                                    string ss = System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName;
                                     string conString = clsDataBase.cnnStore.cnn.ConnectionString;
                                     startInfo.Verb = "runas";
                                     startInfo.Arguments = "\"" + UpdateIds + "\" \"" + store.StoreNumber + "\" \"" + store.RegisterId + "\" \"" + conString + "\" \"" + DataTableToJSONWithStringBuilder(NewVersions).Replace("\"", "\\\"") + "\"";
@@ -384,13 +378,13 @@ WHERE        (FileRep.TBL_UpdateAttachFile.UpdateID IN " + UpdateIds + @") AND (
                                 throw new Exception("دسترسی به پوشه " + UpdateInfo.Rows[i]["DestPath"].ToString().ToUpper().Replace("$WINDIR", Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86)) + " وجود ندارد." + "\n" + Message);
                             }
                         }
-                        if (File.Exists(FileN))
-                            File.Delete(FileN);
+                        if (File.Exists(FileUpdate))
+                            File.Delete(FileUpdate);
                     }
                     catch (Exception ex)
                     {
-                        if (File.Exists(FileN))
-                            File.Delete(FileN);
+                        if (File.Exists(FileUpdate))
+                            File.Delete(FileUpdate);
                         Ret = status.Error;
                         Message = ex.Message;
                         ErrorMessage = ex.Message;
@@ -694,11 +688,11 @@ WHERE INVENTLOCATIONID = @StoreNumber", conn.cnn);
             }
         }
 
-        string severesxiiP = "";
+        string severesxiip = "";
         public string SeverEsxiIP
         {
-            get { return severesxiiP; }
-            set { severesxiiP = value; }
+            get { return severesxiip; }
+            set { severesxiip = value; }
         }
 
         string register1ip = "";

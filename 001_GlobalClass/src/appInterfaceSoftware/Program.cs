@@ -127,7 +127,7 @@ namespace appInterfaceSoftware
                 Status = clsProject.status.UpdatedNow;
             }
 
-            ProcessStartInfo processInfo = new ProcessStartInfo(Application.StartupPath + "\\\\appAutomaticUpdate.exe");
+            ProcessStartInfo processInfo = new ProcessStartInfo(Application.StartupPath + "\\appAutomaticUpdate.exe");
             processInfo.Verb = "runas";
             processInfo.Arguments = "restart appInterfaceSoftware";
             Process.Start(processInfo);
