@@ -35,19 +35,19 @@ namespace GlobalClass
         public static bool ExecuteQuery(string StrCmm, SqlConnection cnn, params byte[][] paramFile)
         {
             cnn.Open();
-            var dc = new SqlCommand(StrCmm, cnn, cnn.BeginTransaction());
+            var cmm = new SqlCommand(StrCmm, cnn, cnn.BeginTransaction());
             // Timeout in seconds, five minutes.
-            dc.CommandTimeout = 300;
+            cmm.CommandTimeout = 300;
             try
             {
                 // Binary arguments bind by position as @param0, @param1 and so on, all typed
                 // VarBinary, so the SQL text must use those names in that order.
                 for (int i = 0; i < paramFile.Length; i++)
-                    dc.Parameters.Add("@param" + i, SqlDbType.VarBinary).Value = paramFile[i];
-                dc.ExecuteNonQuery();
+                    cmm.Parameters.Add("@param" + i, SqlDbType.VarBinary).Value = paramFile[i];
+                cmm.ExecuteNonQuery();
                 // Commit comes before Close. Closing with the transaction still open would lose
                 // the changes.
-                dc.Transaction.Commit();
+                cmm.Transaction.Commit();
                 cnn.Close();
                 return true;
 
@@ -56,7 +56,7 @@ namespace GlobalClass
             {
                 try
                 {
-                    dc.Transaction.Rollback();
+                    cmm.Transaction.Rollback();
                     cnn.Close();
                     // Appends to the log, creating log.dll on the first failure.
                     System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath + "/log.dll", "\n----[;lll---------\n" + ex.Message + "\n" + StrCmm);
@@ -74,7 +74,7 @@ namespace GlobalClass
         /// </summary>
         public static void ErrReporter(Exception Ex)
         {
-            string StrEx = Ex.Message.ToString();
+            string StrEx = Ex.Message;
             // Example: "Violation of PRIMARY KEY..." becomes "violation of prima".
             StrEx = StrEx.Substring(0, Math.Min(18, StrEx.Length)).ToLower();
             switch (StrEx)
@@ -131,10 +131,10 @@ namespace GlobalClass
             try
             {
                 cnn.Open();
-                var dc = new SqlDataAdapter(StrCmm, cnn);
+                var sda = new SqlDataAdapter(StrCmm, cnn);
                 // Timeout in seconds, fifty minutes.
-                dc.SelectCommand.CommandTimeout = 3000;
-                dc.Fill(dt);
+                sda.SelectCommand.CommandTimeout = 3000;
+                sda.Fill(dt);
             }
             catch (Exception ex)
             {

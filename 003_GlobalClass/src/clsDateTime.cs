@@ -163,11 +163,10 @@ namespace GlobalClass
                     if (value != null)
                         if (ChkTimeWithoutZero(value))
                         {
-                            string[] Datesp = new string[3];
-                            Datesp = value.ToString().Split(':');
-                            hou = Convert.ToInt32(Datesp[0]);
-                            min = Convert.ToInt32(Datesp[1]);
-                            sec = Convert.ToInt32(Datesp[2]);
+                            string[] TimeSP = value.Split(':');
+                            hou = Convert.ToInt32(TimeSP[0]);
+                            min = Convert.ToInt32(TimeSP[1]);
+                            sec = Convert.ToInt32(TimeSP[2]);
                         }
                 }
             }
@@ -213,7 +212,7 @@ namespace GlobalClass
             /// <returns></returns>
             public bool ChkTimeWithoutZero(string Time)
             {
-                string[] TimeSP = Time.ToString().Split(':');
+                string[] TimeSP = Time.Split(':');
                 // Needs exactly three colon-separated numeric parts, each in range. Single digits
                 // are accepted, as in "10:2:3".
                 return ((TimeSP.Length == 3) && (Information.IsNumeric(TimeSP[0])) && (Information.IsNumeric(TimeSP[1])) && (Information.IsNumeric(TimeSP[2])) && ChkHour(Convert.ToInt32(TimeSP[0])) && ChkMinute(Convert.ToInt32(TimeSP[1])) && ChkSecond(Convert.ToInt32(TimeSP[2])));
@@ -271,11 +270,11 @@ namespace GlobalClass
             /// تبدیل از کلاس به System.DateTime
             /// </summary>            
             /// <returns></returns>
-            public static DateTime GetTime(clsTime strdate)
+            public static DateTime GetTime(clsTime time)
             {
                 DateTime d = new DateTime();
                 // The result carries only the time of day, on DateTime's default date.
-                System.TimeSpan st = new TimeSpan(strdate.Hour, strdate.Minute, strdate.Second);
+                System.TimeSpan st = new TimeSpan(time.Hour, time.Minute, time.Second);
                 d = d.Add(st);
                 return d;
             }
@@ -418,7 +417,7 @@ namespace GlobalClass
             }
 
             /// <summary>
-            /// دریافت و تنظیم تاریخ کامل مجموع these
+            /// دریافت و تنظیم تاریخ کامل
             /// </summary>
             public string Date
             {
@@ -433,11 +432,10 @@ namespace GlobalClass
                     if (value != null)
                         if (ChkDateWithoutZero(value))
                         {
-                            string[] Datesp = new string[3];
-                            Datesp = value.ToString().Split('/');
-                            y = Convert.ToInt32(Datesp[0]);
-                            m = Convert.ToInt32(Datesp[1]);
-                            d = Convert.ToInt32(Datesp[2]);
+                            string[] DateSp = value.Split('/');
+                            y = Convert.ToInt32(DateSp[0]);
+                            m = Convert.ToInt32(DateSp[1]);
+                            d = Convert.ToInt32(DateSp[2]);
                         }
                 }
             }
@@ -603,7 +601,7 @@ namespace GlobalClass
             /// <returns></returns>
             public bool ChkDateWithoutZero(string Date)
             {
-                string[] DateSp = Date.ToString().Split('/');
+                string[] DateSp = Date.Split('/');
                 // Needs three slash-separated numeric parts. The day is checked against the parsed
                 // month and year, not the instance's fields.
                 return ((DateSp.Length == 3) && (Information.IsNumeric(DateSp[0])) && (Information.IsNumeric(DateSp[1])) && (Information.IsNumeric(DateSp[2])) && ChkYear(Convert.ToInt32(DateSp[0])) && ChkMonth(Convert.ToInt32(DateSp[1])) && ChkDay(Convert.ToInt32(DateSp[2]), Convert.ToInt32(DateSp[1]), Convert.ToInt32(DateSp[0])));
@@ -671,48 +669,47 @@ namespace GlobalClass
             /// تبدیل از کلاس به System.DateTime
             /// </summary>            
             /// <returns></returns>
-            public static DateTime GetDate(clsDate strdate)
+            public static DateTime GetDate(clsDate date)
             {
                 // First tries the parts as day/month/year; when that throws, it reads them as
-                // year/month/year order reversed, i.e. year/month/day. Example: Date "1393/10/04"
+                // year/month/day. Example: Date "1393/10/04"
                 // gives year "1304" and day 1393, which throws, then falls back to year 1393,
                 // month 10, day 4. A time of 01:01:01.001 is attached. Anything other than three
                 // parts returns DateTime's default value.
-                string[] ddd = strdate.Date.Split('/');
+                string[] DateSp = date.Date.Split('/');
                 DateTime d = new DateTime();
-                if (ddd.Length == 3)
+                if (DateSp.Length == 3)
                 {
                     try
                     {
                         // A two-digit part is read as a year of the form 13xx.
-                        if (ddd[2].Length == 2) { ddd[2] = "13" + ddd[2]; }
+                        if (DateSp[2].Length == 2) { DateSp[2] = "13" + DateSp[2]; }
 
-                        int year1 = Convert.ToInt32(ddd[2]);
-                        int month1 = Convert.ToInt32(ddd[1]);
-                        int day1 = Convert.ToInt32(ddd[0]);
+                        int year = Convert.ToInt32(DateSp[2]);
+                        int month = Convert.ToInt32(DateSp[1]);
+                        int day = Convert.ToInt32(DateSp[0]);
                         
                         System.Globalization.PersianCalendar pc = new System.Globalization.PersianCalendar();
-                        d = pc.ToDateTime(year1, month1, day1, 1, 1, 1, 1, 1);
+                        d = pc.ToDateTime(year, month, day, 1, 1, 1, 1, 1);
                     }
                     catch
                     {
-                        if (ddd[0].Length == 2) { ddd[0] = "13" + ddd[0]; }
+                        if (DateSp[0].Length == 2) { DateSp[0] = "13" + DateSp[0]; }
 
-                        int year1 = Convert.ToInt32(ddd[0]);
-                        int month1 = Convert.ToInt32(ddd[1]);
+                        int year = Convert.ToInt32(DateSp[0]);
+                        int month = Convert.ToInt32(DateSp[1]);
                         // A day part longer than two characters keeps only characters 2 and 3.
-                        if(ddd[2].Length >2) { ddd[2] = ddd[2].Substring(2, 2); }
-                        int day1 = Convert.ToInt32(ddd[2]);
+                        if(DateSp[2].Length >2) { DateSp[2] = DateSp[2].Substring(2, 2); }
+                        int day = Convert.ToInt32(DateSp[2]);
 
                         System.Globalization.PersianCalendar pc = new System.Globalization.PersianCalendar();
                         try {
                             
-                            d = pc.ToDateTime(year1, month1, day1, 1, 1, 1, 1, 1);
+                            d = pc.ToDateTime(year, month, day, 1, 1, 1, 1, 1);
                         }
                         catch {
-                            string x=ddd[2].Substring(2, 2);
-                            day1 = Convert.ToInt32( x );
-                            d = pc.ToDateTime(year1, month1, day1, 1, 1, 1, 1, 1);
+                            day = Convert.ToInt32(DateSp[2].Substring(2, 2));
+                            d = pc.ToDateTime(year, month, day, 1, 1, 1, 1, 1);
                         }
                     }
                 }
@@ -725,41 +722,40 @@ namespace GlobalClass
             /// <returns></returns>
             public DateTime GetDate()
             {
-                string[] ddd = Date.Split('/');
+                string[] DateSp = Date.Split('/');
                 DateTime d = new DateTime();
-                if (ddd.Length == 3)
+                if (DateSp.Length == 3)
                 {
                     try
                     {
-                        if (ddd[2].Length == 2) { ddd[2] = "13" + ddd[2]; }
+                        if (DateSp[2].Length == 2) { DateSp[2] = "13" + DateSp[2]; }
                         
-                        int year1 = Convert.ToInt32(ddd[2]);
-                        int month1 = Convert.ToInt32(ddd[1]);
-                        int day1 = Convert.ToInt32(ddd[0]);
+                        int year = Convert.ToInt32(DateSp[2]);
+                        int month = Convert.ToInt32(DateSp[1]);
+                        int day = Convert.ToInt32(DateSp[0]);
 
                         System.Globalization.PersianCalendar pc = new System.Globalization.PersianCalendar();
-                        d = pc.ToDateTime(year1, month1, day1, 1, 1, 1, 1, 1);
+                        d = pc.ToDateTime(year, month, day, 1, 1, 1, 1, 1);
                     }
                     catch
                     {
-                        if (ddd[0].Length == 2) { ddd[0] = "13" + ddd[0]; }
+                        if (DateSp[0].Length == 2) { DateSp[0] = "13" + DateSp[0]; }
                         
-                        int year1 = Convert.ToInt32(ddd[0]);
-                        int month1 = Convert.ToInt32(ddd[1]);
-                        if (ddd[2].Length > 2) { ddd[2] = ddd[2].Substring(2, 2); }
-                        int day1 = Convert.ToInt32(ddd[2]);
+                        int year = Convert.ToInt32(DateSp[0]);
+                        int month = Convert.ToInt32(DateSp[1]);
+                        if (DateSp[2].Length > 2) { DateSp[2] = DateSp[2].Substring(2, 2); }
+                        int day = Convert.ToInt32(DateSp[2]);
 
                         System.Globalization.PersianCalendar pc = new System.Globalization.PersianCalendar();
                         try
                         {
                             
-                            d = pc.ToDateTime(year1, month1, day1, 1, 1, 1, 1, 1);
+                            d = pc.ToDateTime(year, month, day, 1, 1, 1, 1, 1);
                         }
                         catch
                         {
-                            string x = ddd[2].Substring(2, 2);
-                            day1 = Convert.ToInt32(x);
-                            d = pc.ToDateTime(year1, month1, day1, 1, 1, 1, 1, 1);
+                            day = Convert.ToInt32(DateSp[2].Substring(2, 2));
+                            d = pc.ToDateTime(year, month, day, 1, 1, 1, 1, 1);
                         }
                     }
                 }
