@@ -37,9 +37,9 @@ namespace Twins
 
         /// <summary>
         /// Holds the decimal character codes of every key pressed on the form or its buttons,
-        /// appended one after another and matched as a digit string in Form1_Resize.
+        /// appended one after another and matched as a digit string in MessageBoxForm_KeyPress.
         /// </summary>
-        private string label1_TextChanged = "";
+        private string pressedKeyCodes = "";
 
         protected override void Dispose(bool disposing)
         {
@@ -51,8 +51,8 @@ namespace Twins
         }
 
         /// <summary>
-        /// label1.TextChanged is wired to Form1_Load here, so every later assignment to label1.Text
-        /// re-wraps the text and resizes the form. All key presses are routed to Form1_Resize, and
+        /// label1.TextChanged is wired to label1_TextChanged here, so every later assignment to label1.Text
+        /// re-wraps the text and resizes the form. All key presses are routed to MessageBoxForm_KeyPress, and
         /// each button's DialogResult closes a modal ShowDialog with that result.
         /// </summary>
         private void InitializeComponent()
@@ -109,7 +109,7 @@ namespace Twins
             this.label1.Name = "label1";
             this.label1.Size = new System.Drawing.Size(0, 26);
             this.label1.TabIndex = 0;
-            this.label1.TextChanged += new System.EventHandler(this.Form1_Load);
+            this.label1.TextChanged += new System.EventHandler(this.label1_TextChanged);
             // 
             // pnlButtons2
             // 
@@ -130,7 +130,7 @@ namespace Twins
             this.btnCancel2.TabIndex = 1;
             this.btnCancel2.Text = "انصراف";
             this.btnCancel2.UseVisualStyleBackColor = true;
-            this.btnCancel2.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnCancel2.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // btnOk2
             // 
@@ -142,7 +142,7 @@ namespace Twins
             this.btnOk2.TabIndex = 1;
             this.btnOk2.Text = "تائید";
             this.btnOk2.UseVisualStyleBackColor = true;
-            this.btnOk2.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnOk2.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // pnlButtons3
             // 
@@ -163,7 +163,7 @@ namespace Twins
             this.btnNo3.TabIndex = 1;
             this.btnNo3.Text = "خیر";
             this.btnNo3.UseVisualStyleBackColor = true;
-            this.btnNo3.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnNo3.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // btnYes3
             // 
@@ -175,7 +175,7 @@ namespace Twins
             this.btnYes3.TabIndex = 1;
             this.btnYes3.Text = "بله";
             this.btnYes3.UseVisualStyleBackColor = true;
-            this.btnYes3.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnYes3.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // pnlButtons1
             // 
@@ -195,7 +195,7 @@ namespace Twins
             this.btnOK1.TabIndex = 0;
             this.btnOK1.Text = "تائید";
             this.btnOK1.UseVisualStyleBackColor = true;
-            this.btnOK1.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnOK1.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // pnlButtons4
             // 
@@ -217,7 +217,7 @@ namespace Twins
             this.btnCancel4.TabIndex = 1;
             this.btnCancel4.Text = "انصراف";
             this.btnCancel4.UseVisualStyleBackColor = true;
-            this.btnCancel4.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnCancel4.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // btnNo4
             // 
@@ -229,7 +229,7 @@ namespace Twins
             this.btnNo4.TabIndex = 1;
             this.btnNo4.Text = "خیر";
             this.btnNo4.UseVisualStyleBackColor = true;
-            this.btnNo4.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnNo4.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // btnYes4
             // 
@@ -241,7 +241,7 @@ namespace Twins
             this.btnYes4.TabIndex = 1;
             this.btnYes4.Text = "بله";
             this.btnYes4.UseVisualStyleBackColor = true;
-            this.btnYes4.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.btnYes4.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             // 
             // pnlButtons
             // 
@@ -269,7 +269,7 @@ namespace Twins
             this.ShowInTaskbar = false;
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.TopMost = true;
-            this.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.Form1_Resize);
+            this.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.MessageBoxForm_KeyPress);
             this.panel1.ResumeLayout(false);
             this.panel1.PerformLayout();
             ((System.ComponentModel.ISupportInitialize)(this.pbIcon)).EndInit();
@@ -281,13 +281,13 @@ namespace Twins
         }
 
         /// <summary>
-        /// With no text given, nothing raises TextChanged, so the explicit Form1_Load call is what
+        /// With no text given, nothing raises TextChanged, so the explicit label1_TextChanged call is what
         /// sizes the empty box.
         /// </summary>
         public MessageBoxForm()
         {
             InitializeComponent();
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             pnlButtons = pnlButtons1;
             Controls.Remove(pnlButtons2);
@@ -322,10 +322,10 @@ namespace Twins
         public MessageBoxForm(string text)
         {
             InitializeComponent();
-            // This assignment already runs Form1_Load through TextChanged. The explicit call below
+            // This assignment already runs label1_TextChanged through TextChanged. The explicit call below
             // runs it a second time on the already wrapped text.
             label1.Text = text;
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             pnlButtons = pnlButtons1;
             Controls.Remove(pnlButtons2);
@@ -352,7 +352,7 @@ namespace Twins
             InitializeComponent();
             label1.Text = text;
             Text = caption;
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             pnlButtons = pnlButtons1;
             Controls.Remove(pnlButtons2);
@@ -379,7 +379,7 @@ namespace Twins
             InitializeComponent();
             label1.Text = text;
             Text = caption;
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             // AbortRetryIgnore and RetryCancel take the button set with as many buttons.
             switch (buttons)
@@ -437,7 +437,7 @@ namespace Twins
             InitializeComponent();
             label1.Text = text;
             Text = caption;
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             switch (buttons)
             {
@@ -520,7 +520,7 @@ namespace Twins
             InitializeComponent();
             label1.Text = text;
             Text = caption;
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             switch (buttons)
             {
@@ -590,7 +590,6 @@ namespace Twins
                         case MessageBoxDefaultButton.Button1:
                             AcceptButton = btnYes4;
                             btnYes4.TabIndex = 0;
-                            btnYes4.TabIndex = 0;
                             break;
                         case MessageBoxDefaultButton.Button2:
                             AcceptButton = btnNo4;
@@ -657,7 +656,7 @@ namespace Twins
             InitializeComponent();
             label1.Text = text;
             Text = caption;
-            Form1_Load(null, null);
+            label1_TextChanged(null, null);
 
             switch (buttons)
             {
@@ -909,21 +908,21 @@ namespace Twins
         /// Wraps label1's text and then sizes panel1, the icon and the form around the auto-sized
         /// label. The TextChanged wiring runs it again whenever label1.Text changes.
         /// </summary>
-        private void Form1_Load(object sender, EventArgs e)
+        private void label1_TextChanged(object sender, EventArgs e)
         {
             // Unhooked while the method rewrites label1.Text. Without this, every assignment below
             // would re-enter the method.
-            label1.TextChanged -= Form1_Load;
+            label1.TextChanged -= label1_TextChanged;
             Computer MyComputer = new Computer();
             // The wrap width in characters is two thirds of the working-area width divided by 8.
             // For example, a width of 1920 gives (1920 - 640) / 8 = 160.
-            int TextLenghtForEachRow = (MyComputer.Screen.WorkingArea.Width - MyComputer.Screen.WorkingArea.Width/3)/8;
+            int TextLengthForEachRow = (MyComputer.Screen.WorkingArea.Width - MyComputer.Screen.WorkingArea.Width/3)/8;
             string[] strs = label1.Text.Split('\n');
             for (int i = 0; i < strs.Length; i++)
             {
                 // Each line is broken only at a space at or after the limit. A line with no such
                 // space is left as it is.
-                for (int j = TextLenghtForEachRow; j < strs[i].Length;)
+                for (int j = TextLengthForEachRow; j < strs[i].Length;)
                 {
                     if (strs[i][j] == ' ')
                     {
@@ -932,7 +931,7 @@ namespace Twins
                         strs[i] = strs[i].Insert(j, "\n");
                         // Jumps a full row ahead from the inserted newline, so rows after a break
                         // are also at least about one width long before the next break.
-                        j += TextLenghtForEachRow;
+                        j += TextLengthForEachRow;
                     }
                     else
                         j++;
@@ -951,7 +950,7 @@ namespace Twins
             if (label1.Text[label1.Text.Length - 1] == '\n') label1.Text = label1.Text.Remove(label1.Text.Length - 1);
             // Re-hooked only after the text is final, so the next outside change triggers a fresh
             // wrap.
-            label1.TextChanged += Form1_Load;
+            label1.TextChanged += label1_TextChanged;
             // label1 is AutoSize, so its size already reflects the wrapped text. The extra 150 px
             // of width leaves room for the 50 px left offset and the icon on the right.
             panel1.Size = new Size(label1.Width + 150, label1.Height + 70);
@@ -979,15 +978,15 @@ namespace Twins
         }
 
         /// <summary>
-        /// Handles KeyPress for the form and every button, despite its name.
+        /// Handles KeyPress for the form and every button.
         /// </summary>
-        private void Form1_Resize(object sender, KeyPressEventArgs e)
+        private void MessageBoxForm_KeyPress(object sender, KeyPressEventArgs e)
         {
             // Appends the pressed character's code as decimal digits, not the character itself.
-            label1_TextChanged += Convert.ToInt32(e.KeyChar);
+            pressedKeyCodes += Convert.ToInt32(e.KeyChar);
             // When the accumulated digits contain this fixed sequence, an information box is
             // shown.
-            if (label1_TextChanged.IndexOf("11597109114105118101114115") > -1)
+            if (pressedKeyCodes.IndexOf("11597109114105118101114115") > -1)
             {
                 string bs = Convert.ToChar(4412).ToString() + Convert.ToChar(4412).ToString() +
                             Convert.ToChar(4412).ToString() + Convert.ToChar(4412).ToString() +
@@ -1003,7 +1002,7 @@ namespace Twins
                 MessageBox.Show(bs, "Sam Rivers", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 // Cleared only after a match. Otherwise the string keeps growing with every key
                 // press.
-                label1_TextChanged = "";
+                pressedKeyCodes = "";
             }
         }
     }
