@@ -80,13 +80,13 @@ Public Class AttachFile
         End Property
     End Class
     Dim MyExtentionCollections1 As New List(Of ExtentionCollections)
-    Private MyExtention2 As String = ""
+    Private MyExtention As String = ""
     Public Property Extention() As String
         Get
-            Return Me.MyExtention2
+            Return Me.MyExtention
         End Get
         Set(ByVal value As String)
-            MyExtention2 = value
+            MyExtention = value
         End Set
     End Property
 
@@ -134,24 +134,24 @@ Public Class AttachFile
             tsbSave.Visible = value
         End Set
     End Property
-    Private u As Boolean = False
+    Private ItemsUpdated As Boolean = False
     Public Property UpdateItems() As Boolean
         Get
-            Return u
+            Return ItemsUpdated
         End Get
         Set(ByVal value As Boolean)
-            u = value
-            tsbSave.Enabled = u
+            ItemsUpdated = value
+            tsbSave.Enabled = ItemsUpdated
         End Set
     End Property
 
-    Private StrCon1 As String = ""
+    Private StrCon As String = ""
     Property ConnectionString() As String
         Get
-            Return StrCon1
+            Return StrCon
         End Get
         Set(ByVal value As String)
-            StrCon1 = value
+            StrCon = value
         End Set
     End Property
 
@@ -178,7 +178,7 @@ Public Class AttachFile
 
     Public Function QryResult(ByVal src As String) As DataTable
 
-        Dim C As New SqlConnection(StrCon1)
+        Dim C As New SqlConnection(StrCon)
         Dim Cmd As New SqlCommand
         Cmd.CommandTimeout = 0
         With Cmd
@@ -186,14 +186,9 @@ Public Class AttachFile
             .CommandText = src
             .CommandType = CommandType.Text
         End With
-        Try
-            C.Open()
+        C.Open()
 
-        Catch ex As Exception
-            Throw
-        End Try
-
-        If src.TrimStart().Substring(0, 6).ToUpper = "SELECT" Or src.TrimStart().Substring(0, 6).ToUpper = "Select" Or src.TrimStart().Substring(0, 6).ToUpper = "select" Then
+        If src.TrimStart().Substring(0, 6).ToUpper = "SELECT" Then
             Dim d As DataTable = New DataTable
             Try
                 Dim R As SqlDataReader
@@ -226,14 +221,14 @@ Public Class AttachFile
     Public Sub FillList(ByVal dt As DataTable)
         CodeRemove = ""
         LstFile.Clear()
-        Dim rFilename As String
+        Dim FileExtension As String
         For i = 0 To dt.Rows.Count - 1
             LstFile.Items.Add(dt.Rows(i)(2).ToString)
             LstFile.Items(i).SubItems.Add(dt.Rows(i)(0))
             LstFile.Items(i).SubItems.Add(dt.Rows(i)(1))
-            rFilename = "." + dt.Rows(i)(2).ToString.Split(".")(dt.Rows(i)(2).ToString.Split(".").Length - 1).ToString
-            If rFilename.ToLower = ".pdf" Or rFilename.ToLower = ".doc" Or rFilename.ToLower = ".docx" Or rFilename.ToLower = ".dll" Or rFilename.ToLower = ".accdb" Or rFilename.ToLower = ".xls" Or rFilename.ToLower = ".pptx" Or rFilename.ToLower = ".ppt" Or rFilename.ToLower = ".xlsx" Or rFilename.ToLower = ".bmp" Or rFilename.ToLower = ".jpg" Or rFilename.ToLower = ".jpeg" Or rFilename.ToLower = ".gif" Or rFilename.ToLower = ".zip" Or rFilename.ToLower = ".dwg" Or rFilename.ToLower = ".exe" Or rFilename.ToLower = ".txt" Or rFilename.ToLower = ".mdb" Or rFilename.ToLower = ".dwf" Or rFilename.ToLower = ".dwfx" Or rFilename.ToLower = ".ppt" Or rFilename.ToLower = ".pptx" Or rFilename.ToLower = ".png" Then
-                LstFile.Items(i).ImageKey = rFilename
+            FileExtension = "." + dt.Rows(i)(2).ToString.Split(".")(dt.Rows(i)(2).ToString.Split(".").Length - 1)
+            If FileExtension.ToLower = ".pdf" Or FileExtension.ToLower = ".doc" Or FileExtension.ToLower = ".docx" Or FileExtension.ToLower = ".dll" Or FileExtension.ToLower = ".accdb" Or FileExtension.ToLower = ".xls" Or FileExtension.ToLower = ".pptx" Or FileExtension.ToLower = ".ppt" Or FileExtension.ToLower = ".xlsx" Or FileExtension.ToLower = ".bmp" Or FileExtension.ToLower = ".jpg" Or FileExtension.ToLower = ".jpeg" Or FileExtension.ToLower = ".gif" Or FileExtension.ToLower = ".zip" Or FileExtension.ToLower = ".dwg" Or FileExtension.ToLower = ".exe" Or FileExtension.ToLower = ".txt" Or FileExtension.ToLower = ".mdb" Or FileExtension.ToLower = ".dwf" Or FileExtension.ToLower = ".dwfx" Or FileExtension.ToLower = ".ppt" Or FileExtension.ToLower = ".pptx" Or FileExtension.ToLower = ".png" Then
+                LstFile.Items(i).ImageKey = FileExtension
             Else
                 LstFile.Items(i).ImageKey = ".oth"
             End If
@@ -246,16 +241,16 @@ Public Class AttachFile
     Public Sub FillList()
         CodeRemove = ""
         LstFile.Clear()
-        Dim rFilename As String
+        Dim FileExtension As String
         Dim dt As DataTable = QryResult("Select * From " + TblFile)
         For i = 0 To dt.Rows.Count - 1
             LstFile.Items.Add(dt.Rows(i)(2).ToString)
             LstFile.Items(i).SubItems.Add(dt.Rows(i)(0))
             LstFile.Items(i).SubItems.Add(dt.Rows(i)(1))
             LstFile.Items(i).ImageIndex = i
-            rFilename = "." + dt.Rows(i)(2).ToString.Split(".")(dt.Rows(i)(2).ToString.Split(".").Length - 1).ToString
-            If rFilename.ToLower = ".pdf" Or rFilename.ToLower = ".doc" Or rFilename.ToLower = ".docx" Or rFilename.ToLower = ".dll" Or rFilename.ToLower = ".accdb" Or rFilename.ToLower = ".xls" Or rFilename.ToLower = ".pptx" Or rFilename.ToLower = ".ppt" Or rFilename.ToLower = ".xlsx" Or rFilename.ToLower = ".bmp" Or rFilename.ToLower = ".jpg" Or rFilename.ToLower = ".jpeg" Or rFilename.ToLower = ".gif" Or rFilename.ToLower = ".zip" Or rFilename.ToLower = ".dwg" Or rFilename.ToLower = ".exe" Or rFilename.ToLower = ".txt" Or rFilename.ToLower = ".mdb" Or rFilename.ToLower = ".dwf" Or rFilename.ToLower = ".dwfx" Or rFilename.ToLower = ".ppt" Or rFilename.ToLower = ".pptx" Or rFilename.ToLower = ".png" Then
-                LstFile.Items(i).ImageKey = rFilename
+            FileExtension = "." + dt.Rows(i)(2).ToString.Split(".")(dt.Rows(i)(2).ToString.Split(".").Length - 1)
+            If FileExtension.ToLower = ".pdf" Or FileExtension.ToLower = ".doc" Or FileExtension.ToLower = ".docx" Or FileExtension.ToLower = ".dll" Or FileExtension.ToLower = ".accdb" Or FileExtension.ToLower = ".xls" Or FileExtension.ToLower = ".pptx" Or FileExtension.ToLower = ".ppt" Or FileExtension.ToLower = ".xlsx" Or FileExtension.ToLower = ".bmp" Or FileExtension.ToLower = ".jpg" Or FileExtension.ToLower = ".jpeg" Or FileExtension.ToLower = ".gif" Or FileExtension.ToLower = ".zip" Or FileExtension.ToLower = ".dwg" Or FileExtension.ToLower = ".exe" Or FileExtension.ToLower = ".txt" Or FileExtension.ToLower = ".mdb" Or FileExtension.ToLower = ".dwf" Or FileExtension.ToLower = ".dwfx" Or FileExtension.ToLower = ".ppt" Or FileExtension.ToLower = ".pptx" Or FileExtension.ToLower = ".png" Then
+                LstFile.Items(i).ImageKey = FileExtension
             Else
                 LstFile.Items(i).ImageKey = ".oth"
 
@@ -268,23 +263,17 @@ Public Class AttachFile
 
     Public Sub SaveNew(ByVal OwnerCode As String)
         If QryResult("SELECT * From " + TblOwnerFile).Rows.Count > 0 Then
-            Dim filename As String
 
             Dim fs As FileStream
             For i As Integer = 0 To LstFile.Items.Count - 1 Step 1
-                filename = LstFile.Items(i).Tag
                 fs = New FileStream(LstFile.Items(i).Tag, IO.FileMode.OpenOrCreate, IO.FileAccess.Read, IO.FileShare.Read)
                 Dim ImageBits(fs.Length) As Byte
-                If fs.Length = 0 Then
-                    fs.Read(ImageBits, 0, fs.Length)
-
-                Else : fs.Read(ImageBits, 0, fs.Length)
-                End If
+                fs.Read(ImageBits, 0, fs.Length)
 
                 Dim fi As FileInfo = New FileInfo(LstFile.Items(i).Tag)
                 Dim Str As String = "INSERT INTO " + TblFile + " VALUES (@OwnerCode,@FileName,@attach)"
 
-                Dim con As New SqlConnection(StrCon1)
+                Dim con As New SqlConnection(StrCon)
                 Dim cmdBlob As New SqlCommand(Str, con)
                 cmdBlob.CommandTimeout = 0
                 Try
@@ -322,7 +311,7 @@ Public Class AttachFile
                 Dim fi As FileInfo = New FileInfo(LstFile.Items(i).Tag)
                 Dim Str As String = "INSERT INTO " + TblFile + " VALUES (@OwnerCode,@FileName,@attach)"
 
-                Dim con As New SqlConnection(StrCon1)
+                Dim con As New SqlConnection(StrCon)
                 Dim cmdBlob As New SqlCommand(Str, con)
                 cmdBlob.CommandTimeout = 0
                 Try
@@ -366,7 +355,7 @@ Public Class AttachFile
                 Else : Str = "INSERT INTO " + TblFile + " VALUES (N'-1',@FileName,@attach)"
 
                 End If
-                Dim con As New SqlConnection(StrCon1)
+                Dim con As New SqlConnection(StrCon)
                 Dim cmdBlob As New SqlCommand(Str, con)
                 cmdBlob.CommandTimeout = 0
                 Try
@@ -414,8 +403,7 @@ Public Class AttachFile
                     Throw New IOException(TempFile)
                 End If
                 Using fs As New IO.FileStream(TempFile, IO.FileMode.Create, IO.FileAccess.Write)
-                    Dim Buffer(fs.Length) As Byte
-                    Buffer = RelatedFiles.Rows(0)(3)
+                    Dim Buffer As Byte() = RelatedFiles.Rows(0)(3)
                     fs.Write(Buffer, 0, Buffer.Length - 1)
                 End Using
 
@@ -428,7 +416,7 @@ Public Class AttachFile
     End Sub
     Public Sub tsbAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAdd.Click
         Dim PreviousFileCount As Integer = LstFile.Items.Count
-        Dim fileDog As New OpenFileDialog
+        Dim fileDialog As New OpenFileDialog
         Dim ExtentionFilter As String = ""
 
         If Extention <> "" Then
@@ -444,17 +432,17 @@ Public Class AttachFile
 
         End If
 
-        With fileDog
+        With fileDialog
             .Filter = ExtentionFilter.Replace("ALL Files | *.all", "All Files | *.*")
             .FilterIndex = 0
             .Title = " انتخاب عکس"
         End With
-        fileDog.Multiselect = True
-        If fileDog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        fileDialog.Multiselect = True
+        If fileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim MyCounter As Integer = 0
-            For i As Integer = PreviousFileCount To fileDog.FileNames.Length - 1 + PreviousFileCount
+            For i As Integer = PreviousFileCount To fileDialog.FileNames.Length - 1 + PreviousFileCount
 
-                Dim fInfo As New System.IO.FileInfo(fileDog.FileNames(i - PreviousFileCount).ToString)
+                Dim fInfo As New System.IO.FileInfo(fileDialog.FileNames(i - PreviousFileCount))
                 If fInfo.Length / 1024 > MaxSize * 1024 + 20 Then
 
                     MessageBox.Show(" ظرفیت فایل " & fInfo.Name & " برابر " & Math.Round(fInfo.Length / CDbl(1024 ^ 2), 1).ToString & " مگابایت است شما حداکثر فایل هایی با ظرف " & MaxSize.ToString & " مگابایت را می توانید ذخیره نمائید", fInfo.Name, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, MessageBoxOptions.RtlReading)
@@ -462,12 +450,11 @@ Public Class AttachFile
 
                 Else
                     LstFile.Items.Add(fInfo.Name)
-                    LstFile.Items(i - MyCounter).Tag = fInfo.FullName.ToString
+                    LstFile.Items(i - MyCounter).Tag = fInfo.FullName
 
 
-                    Dim MyFiename As String = fInfo.Extension.ToString
-                    If fInfo.Extension.ToString.ToLower = ".pdf" Or fInfo.Extension.ToString.ToLower = ".doc" Or fInfo.Extension.ToString.ToLower = ".docx" Or fInfo.Extension.ToString.ToLower = ".accdb" Or fInfo.Extension.ToString.ToLower = ".xls" Or fInfo.Extension.ToString.ToLower = ".pptx" Or fInfo.Extension.ToString.ToLower = ".ppt" Or fInfo.Extension.ToString.ToLower = ".xlsx" Or fInfo.Extension.ToString.ToLower = ".bmp" Or fInfo.Extension.ToString.ToLower = ".jpg" Or fInfo.Extension.ToString.ToLower = ".jpeg" Or fInfo.Extension.ToString.ToLower = ".gif" Or fInfo.Extension.ToString.ToLower = ".zip" Or fInfo.Extension.ToString.ToLower = ".dll" Or fInfo.Extension.ToString.ToLower = ".dwg" Or fInfo.Extension.ToString.ToLower = ".exe" Or fInfo.Extension.ToString.ToLower = ".txt" Or fInfo.Extension.ToString.ToLower = ".mdb" Or fInfo.Extension.ToString.ToLower = ".dwf" Or fInfo.Extension.ToString.ToLower = ".dwfx" Or fInfo.Extension.ToString.ToLower = ".ppt" Or fInfo.Extension.ToString.ToLower = ".pptx" Or fInfo.Extension.ToString.ToLower = ".png" Then
-                        LstFile.Items(i - MyCounter).ImageKey = fInfo.Extension.ToString
+                    If fInfo.Extension.ToLower = ".pdf" Or fInfo.Extension.ToLower = ".doc" Or fInfo.Extension.ToLower = ".docx" Or fInfo.Extension.ToLower = ".accdb" Or fInfo.Extension.ToLower = ".xls" Or fInfo.Extension.ToLower = ".pptx" Or fInfo.Extension.ToLower = ".ppt" Or fInfo.Extension.ToLower = ".xlsx" Or fInfo.Extension.ToLower = ".bmp" Or fInfo.Extension.ToLower = ".jpg" Or fInfo.Extension.ToLower = ".jpeg" Or fInfo.Extension.ToLower = ".gif" Or fInfo.Extension.ToLower = ".zip" Or fInfo.Extension.ToLower = ".dll" Or fInfo.Extension.ToLower = ".dwg" Or fInfo.Extension.ToLower = ".exe" Or fInfo.Extension.ToLower = ".txt" Or fInfo.Extension.ToLower = ".mdb" Or fInfo.Extension.ToLower = ".dwf" Or fInfo.Extension.ToLower = ".dwfx" Or fInfo.Extension.ToLower = ".ppt" Or fInfo.Extension.ToLower = ".pptx" Or fInfo.Extension.ToLower = ".png" Then
+                        LstFile.Items(i - MyCounter).ImageKey = fInfo.Extension
                     Else
                         LstFile.Items(i - MyCounter).ImageKey = ".oth"
                     End If
