@@ -39,7 +39,7 @@ Public Class clsTheme
     ''' </summary>
     Public pnlMainImage As Drawing.Image
 #End Region
-#Region "New Mothers"
+#Region "Constructors"
     ''' <summary>
     ''' Builds the same scheme as the first named preset in New(thm). When either set of values
     ''' changes, the other must be changed to match, or the default scheme will differ depending on

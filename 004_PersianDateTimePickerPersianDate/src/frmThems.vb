@@ -2,7 +2,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.IO
 
 Public Class frmThems
-    Dim ctrl As New Control
+    Dim SelectedControl As New Control
     Dim newTheme As New clsTheme
     Public Theme As New clsTheme
     Public Sub New()
@@ -22,13 +22,13 @@ Public Class frmThems
 
     End Sub
     Private Sub AddClickHandler(ByVal ctrl As Control)
-        AddHandler ctrl.Click, AddressOf mainPannel_Click
+        AddHandler ctrl.Click, AddressOf mainPanel_Click
         For i As Integer = 0 To ctrl.Controls.Count - 1
             AddClickHandler(ctrl.Controls(i))
         Next
     End Sub
-    Private Sub mainPannel_Click(ByVal sender As Object, ByVal e As EventArgs)
-        ctrl = CType(sender, Control)
+    Private Sub mainPanel_Click(ByVal sender As Object, ByVal e As EventArgs)
+        SelectedControl = CType(sender, Control)
 
     End Sub
 
@@ -36,9 +36,9 @@ Public Class frmThems
     Private Sub btnBackColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackColor.Click
         Dim objColor As New ColorDialog()
         If (objColor.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            ctrl.BackColor = objColor.Color
-            If (ctrl.Name.Length < 4) And (Not (ctrl.Name = "l36")) And (Not (ctrl.Name = "l37")) Then
-                l41_BackColorChanged(ctrl, Nothing)
+            SelectedControl.BackColor = objColor.Color
+            If (SelectedControl.Name.Length < 4) And (Not (SelectedControl.Name = "l36")) And (Not (SelectedControl.Name = "l37")) Then
+                lblDays_BackColorChanged(SelectedControl, Nothing)
             End If
         End If
     End Sub
@@ -46,9 +46,9 @@ Public Class frmThems
     Private Sub btnForeColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnForeColor.Click
         Dim objColor As New ColorDialog()
         If (objColor.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            ctrl.ForeColor = objColor.Color
-            If (ctrl.Name.Length < 4) And (Not (ctrl.Name = "l36")) And (Not (ctrl.Name = "l37")) Then
-                l41_ForeColorChanged(ctrl, Nothing)
+            SelectedControl.ForeColor = objColor.Color
+            If (SelectedControl.Name.Length < 4) And (Not (SelectedControl.Name = "l36")) And (Not (SelectedControl.Name = "l37")) Then
+                lblDays_ForeColorChanged(SelectedControl, Nothing)
             End If
         End If
     End Sub
@@ -207,26 +207,26 @@ Public Class frmThems
         ChangeThemes(Theme)
     End Sub
     Public Sub Save(ByVal thm As clsTheme)
-        Dim objb As New BinaryFormatter
+        Dim formatter As New BinaryFormatter
         Dim sfd As New SaveFileDialog
         sfd.Filter = "Themes Persian Calender(*.thm)|*.thm"
         If (sfd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            Dim obj As New System.IO.FileStream(sfd.FileName, System.IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-            objb.Serialize(obj, thm)
-            obj.Close()
+            Dim themeFile As New System.IO.FileStream(sfd.FileName, System.IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+            formatter.Serialize(themeFile, thm)
+            themeFile.Close()
         End If
 
     End Sub
     Public Function Open() As clsTheme
-        Dim objb As New BinaryFormatter
+        Dim formatter As New BinaryFormatter
         Dim ofd As New OpenFileDialog
-        objb.Binder = New ThemeBinder()
+        formatter.Binder = New ThemeBinder()
 
         ofd.Filter = "Themes Persian Calender(*.thm)|*.thm"
         If (ofd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
             Try
-                Using obj As New System.IO.FileStream(ofd.FileName, FileMode.Open, FileAccess.Read)
-                    Open = CType(objb.Deserialize(obj), clsTheme)
+                Using themeFile As New System.IO.FileStream(ofd.FileName, FileMode.Open, FileAccess.Read)
+                    Open = CType(formatter.Deserialize(themeFile), clsTheme)
                 End Using
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
@@ -249,7 +249,7 @@ Public Class frmThems
         End Function
     End Class
 
-    Private Sub l41_ForeColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l41.ForeColorChanged, l40.ForeColorChanged, l39.ForeColorChanged, l31.ForeColorChanged, l32.ForeColorChanged, l33.ForeColorChanged, l34.ForeColorChanged, l35.ForeColorChanged, l38.ForeColorChanged, l42.ForeColorChanged, l1.ForeColorChanged, l2.ForeColorChanged, l3.ForeColorChanged, l4.ForeColorChanged, l5.ForeColorChanged, l6.ForeColorChanged, l7.ForeColorChanged, l8.ForeColorChanged, l9.ForeColorChanged, l10.ForeColorChanged, l11.ForeColorChanged, l12.ForeColorChanged, l13.ForeColorChanged, l14.ForeColorChanged, l15.ForeColorChanged, l16.ForeColorChanged, l17.ForeColorChanged, l18.ForeColorChanged, l19.ForeColorChanged, l20.ForeColorChanged, l21.ForeColorChanged, l22.ForeColorChanged, l23.ForeColorChanged, l24.ForeColorChanged, l25.ForeColorChanged, l26.ForeColorChanged, l27.ForeColorChanged, l28.ForeColorChanged, l29.ForeColorChanged, l30.ForeColorChanged
+    Private Sub lblDays_ForeColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l41.ForeColorChanged, l40.ForeColorChanged, l39.ForeColorChanged, l31.ForeColorChanged, l32.ForeColorChanged, l33.ForeColorChanged, l34.ForeColorChanged, l35.ForeColorChanged, l38.ForeColorChanged, l42.ForeColorChanged, l1.ForeColorChanged, l2.ForeColorChanged, l3.ForeColorChanged, l4.ForeColorChanged, l5.ForeColorChanged, l6.ForeColorChanged, l7.ForeColorChanged, l8.ForeColorChanged, l9.ForeColorChanged, l10.ForeColorChanged, l11.ForeColorChanged, l12.ForeColorChanged, l13.ForeColorChanged, l14.ForeColorChanged, l15.ForeColorChanged, l16.ForeColorChanged, l17.ForeColorChanged, l18.ForeColorChanged, l19.ForeColorChanged, l20.ForeColorChanged, l21.ForeColorChanged, l22.ForeColorChanged, l23.ForeColorChanged, l24.ForeColorChanged, l25.ForeColorChanged, l26.ForeColorChanged, l27.ForeColorChanged, l28.ForeColorChanged, l29.ForeColorChanged, l30.ForeColorChanged
         For index As Integer = 0 To Me.pnlMain.Controls.Count - 1
             If (Me.pnlMain.Controls(index).Name.Length < 4) And (Not (Me.pnlMain.Controls(index).Name = "l36")) And (Not (Me.pnlMain.Controls(index).Name = "l37")) Then
                 Me.pnlMain.Controls(index).ForeColor = CType(sender, Label).ForeColor
@@ -257,7 +257,7 @@ Public Class frmThems
         Next
 
     End Sub
-    Private Sub l41_BackColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l41.BackColorChanged, l40.BackColorChanged, l39.BackColorChanged, l35.BackColorChanged, l34.BackColorChanged, l42.BackColorChanged, l23.BackColorChanged, l24.BackColorChanged, l25.BackColorChanged, l26.BackColorChanged, l38.BackColorChanged, l30.BackColorChanged, l31.BackColorChanged, l32.BackColorChanged, l33.BackColorChanged, l5.BackColorChanged, l6.BackColorChanged, l7.BackColorChanged, l8.BackColorChanged, l9.BackColorChanged, l10.BackColorChanged, l11.BackColorChanged, l12.BackColorChanged, l13.BackColorChanged, l14.BackColorChanged, l15.BackColorChanged, l16.BackColorChanged, l17.BackColorChanged, l18.BackColorChanged, l19.BackColorChanged, l20.BackColorChanged, l21.BackColorChanged, l22.BackColorChanged, l29.BackColorChanged, l28.BackColorChanged, l27.BackColorChanged, l1.BackColorChanged, l2.BackColorChanged, l3.BackColorChanged, l4.BackColorChanged
+    Private Sub lblDays_BackColorChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l41.BackColorChanged, l40.BackColorChanged, l39.BackColorChanged, l35.BackColorChanged, l34.BackColorChanged, l42.BackColorChanged, l23.BackColorChanged, l24.BackColorChanged, l25.BackColorChanged, l26.BackColorChanged, l38.BackColorChanged, l30.BackColorChanged, l31.BackColorChanged, l32.BackColorChanged, l33.BackColorChanged, l5.BackColorChanged, l6.BackColorChanged, l7.BackColorChanged, l8.BackColorChanged, l9.BackColorChanged, l10.BackColorChanged, l11.BackColorChanged, l12.BackColorChanged, l13.BackColorChanged, l14.BackColorChanged, l15.BackColorChanged, l16.BackColorChanged, l17.BackColorChanged, l18.BackColorChanged, l19.BackColorChanged, l20.BackColorChanged, l21.BackColorChanged, l22.BackColorChanged, l29.BackColorChanged, l28.BackColorChanged, l27.BackColorChanged, l1.BackColorChanged, l2.BackColorChanged, l3.BackColorChanged, l4.BackColorChanged
         For index As Integer = 0 To Me.pnlMain.Controls.Count - 1
             If (Me.pnlMain.Controls(index).Name.Length < 4) And (Not (Me.pnlMain.Controls(index).Name = "l36")) And (Not (Me.pnlMain.Controls(index).Name = "l37")) Then
                 Me.pnlMain.Controls(index).BackColor = CType(sender, Label).BackColor
