@@ -486,7 +486,7 @@ Public Class AttachFile
 
     Private Sub tssbView_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tssbView.ButtonClick
         CType(tssbView.DropDownItems(LstFile.View), ToolStripMenuItem).Checked = False
-        Me.LstFile.View = IIf(LstFile.View = View.LargeIcon, 2, Val(LstFile.View + 1) Mod 5)
+        Me.LstFile.View = IIf(LstFile.View = View.LargeIcon, View.SmallIcon, Val(LstFile.View + 1) Mod 5)
         CType(tssbView.DropDownItems(LstFile.View), ToolStripMenuItem).Checked = True
     End Sub
 

@@ -65,11 +65,11 @@ namespace GlobalClass
                 lst.Items.Add(new ListViewItem(new string[]{r[DisplayFieldName].ToString(),r[ValueFieldName].ToString()}));
             lst.Columns[0].Name = DisplayFieldName;
         }
-        public static void FillDataGridView(DataGridView rgv, DataTable dt)
+        public static void FillDataGridView(DataGridView dgv, DataTable dt)
         { try {
              if (dt == null) return;
-             rgv.DataSource =  dt;
-            rgv.DataMember =  dt.TableName ;
+             dgv.DataSource =  dt;
+            dgv.DataMember =  dt.TableName ;
 
                 }
             catch (Exception) { }
