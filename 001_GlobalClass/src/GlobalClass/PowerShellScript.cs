@@ -48,11 +48,12 @@ namespace GlobalClass
                         }
                     }
                 }
-                var PowerShellInstance = PowerShell.Create();
-                PowerShellInstance.Runspace = Runspace;
                 using (Runspace)
-                using (PowerShellInstance)
+                using (PowerShell PowerShellInstance = PowerShell.Create())
+                {
+                    PowerShellInstance.Runspace = Runspace;
                     Result = PowerShellInstance.AddScript(Script).Invoke();
+                }
 
             }
             catch (Exception ex)
